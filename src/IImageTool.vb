@@ -1,0 +1,8 @@
+''' <summary>
+''' Tools implement this to load, save and apply their settings through an IniProfile.
+''' </summary>
+Public Interface IImageTool
+    Sub Read(ByVal profile As IniProfile)
+    Sub Write(ByVal profile As IniProfile)
+    Sub Apply()
+End Interface
