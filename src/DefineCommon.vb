@@ -107,6 +107,7 @@ Public Class DefineCommon
         pictZumen = 3
         pictMap = 4
         pictMovie = 5
+        pictFloor = 5
     End Enum
 
     '環境設定　画像処理用定数

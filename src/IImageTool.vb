@@ -5,4 +5,5 @@ Public Interface IImageTool
     Sub Read(ByVal profile As IniProfile)
     Sub Write(ByVal profile As IniProfile)
     Sub Apply()
+    ReadOnly Property ToolName As String
 End Interface

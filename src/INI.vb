@@ -64,8 +64,8 @@ Public Class IniProfile : Implements IDisposable
     Private Declare Auto Function WritePrivateProfileString _
         Lib "KERNEL32.DLL" Alias "WritePrivateProfileString" ( _
             ByVal lpApplicationName As String, _
-            ByVal lpKeyName As String, _
-            ByVal lpString As String, _
+            <MarshalAs(UnmanagedType.LPTStr)> ByVal lpKeyName As String, _
+            <MarshalAs(UnmanagedType.LPTStr)> ByVal lpString As String, _
             ByVal lpFileName As String) _
         As Integer
 

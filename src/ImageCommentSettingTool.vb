@@ -44,7 +44,7 @@ Public Class ImageCommentSettingTool
         End Set
     End Property
 
-    Public ReadOnly Property ToolName As String
+    Public ReadOnly Property ToolName As String Implements IImageTool.ToolName
         Get
             Return "簡易コメント初期値設定"
         End Get

@@ -65,7 +65,7 @@ Public Class ImageCommentTool
         End Set
     End Property
 
-    ReadOnly Property ToolName() As String
+    ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "画像コメント"
         End Get

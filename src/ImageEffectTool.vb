@@ -21,7 +21,7 @@ Public Class ImageEffectTool
   ''' <summary>
   ''' ツール名
   ''' </summary>
-  Protected Friend ReadOnly Property ToolName() As String
+  Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
     Get
       Return "画像効果"
     End Get

@@ -172,7 +172,7 @@ Public Class ImageJpegConv
     Private typ_JPEG_PDCT As Object
     Private m_OpenExt As String
     Private m_DispErr As Boolean
-    Private mainImageKit As IMAGEKIT7Lib.ImageKit
+    Private mainImageKit As IMAGEKIT7Lib.ImageKit = New IMAGEKIT7Lib.ImageKitClass()
 
     ' コンストラクタ
     Public Sub New()

@@ -22,7 +22,7 @@ Public Class ImageQRCodeTool
   ''' <summary>
   ''' ツール名
   ''' </summary>
-  Protected Friend ReadOnly Property ToolName() As String
+  Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
     Get
       Return "QRコード設定"
     End Get

@@ -22,7 +22,7 @@ Public Class ImageResizeSettingTool
         End Set
     End Property
 
-    Public ReadOnly Property ToolName As System.String
+    Public ReadOnly Property ToolName As System.String Implements IImageTool.ToolName
         Get
             Return "自動リサイズの設定"
         End Get

@@ -19,7 +19,7 @@ Public Class ImageResizeTool
     ''' <summary>
     ''' ツール名
     ''' </summary>
-    Protected Friend ReadOnly Property ToolName() As String
+    Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "リサイズ"
         End Get

@@ -29,7 +29,7 @@ Public Class ImageRotateTool
     ''' <summary>
     ''' このツールの名称
     ''' </summary>
-    Protected Friend ReadOnly Property ToolName() As String
+    Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "回転・反転"
         End Get

@@ -18,7 +18,7 @@ Public Class ImageSaveOptionTool
         End Set
     End Property
 
-    Protected Friend ReadOnly Property ToolName() As String
+    Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "保存設定"
         End Get

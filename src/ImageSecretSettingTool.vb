@@ -23,7 +23,7 @@ Partial Public Class ImageSecretSettingTool
     ''' <summary>
     ''' ツール名
     ''' </summary>
-    Public ReadOnly Property ToolName() As String
+    Public ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "自動透かし設定"
         End Get

@@ -17,7 +17,7 @@ Public Class ImageSecretTool
     End Property
 
     ''' <summary>ツール名称</summary>
-    Protected Friend ReadOnly Property ToolName() As String
+    Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "電子透かし"
         End Get

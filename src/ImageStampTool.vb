@@ -22,7 +22,7 @@ Public Class ImageStampTool
     ''' <summary>
     ''' ツール名
     ''' </summary>
-    Protected Friend ReadOnly Property ToolName() As String
+    Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "スタンプ設定"
         End Get

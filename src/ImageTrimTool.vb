@@ -26,7 +26,7 @@ Public Class ImageTrimTool
         End Set
     End Property
 
-    Protected Friend ReadOnly Property ToolName() As String
+    Protected Friend ReadOnly Property ToolName() As String Implements IImageTool.ToolName
         Get
             Return "トリミング"
         End Get

@@ -125,10 +125,10 @@ Partial Public Class MainMaster
         dblValue = 0
         sabun = 0
 
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
 
             ' A floor-plan grid is always one row, whatever cnt is.
-            If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+            If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
                 setRow = 1
             Else
                 ' Rows are cnt / m_Col rounded up, with a minimum of one. cnt = 10 gives 2 full
@@ -152,7 +152,7 @@ Partial Public Class MainMaster
                 setRow = dblValue
             End If
         Else
-            If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+            If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
                 setRow = 1
             Else
                 ' Move mode shows a fixed 5 rows (20 cells) for up to 20 images. Above that it
@@ -207,9 +207,9 @@ Partial Public Class MainMaster
 
         If m_DynamicUC IsNot Nothing Then m_UC = Nothing
         ' The shared connection is closed and cleared when the form closes.
-        If g_db IsNot Nothing Then
-            g_db.DBClose()
-            g_db = Nothing
+        If DefineCommon._db IsNot Nothing Then
+            DefineCommon._db.DBClose()
+            DefineCommon._db = Nothing
         End If
     End Sub
 
@@ -223,13 +223,13 @@ Partial Public Class MainMaster
         Dim blnResult As Boolean = False
 
         'DBを既に使っていた場合は閉じておく
-        If g_db IsNot Nothing Then
-            g_db.DBClose()
-            g_db.Dispose()
+        If DefineCommon._db IsNot Nothing Then
+            DefineCommon._db.DBClose()
+            DefineCommon._db.Dispose()
         End If
 
         '初期化
-        g_db = New DBImage(Nothing, Nothing)
+        DefineCommon._db = New DBImage(Nothing, Nothing)
         Try
             blnResult = LoadBukkenDB()
         Catch ex As Exception
@@ -249,7 +249,7 @@ Partial Public Class MainMaster
         ' KeyPreview is on in the designer, so these keys reach the form before the focused
         ' control.
         Me.m_ShiftKeyDown = False
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
             ' Ctrl+A selects all only in registration mode.
             If e.KeyData = (Keys.Control Or Keys.A) Then
                 全選択ToolStripMenuItem.PerformClick()
@@ -266,7 +266,7 @@ Partial Public Class MainMaster
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub MainMaster_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
             ' Delete removes images only when none of the four comment fields has focus, so Delete
             ' inside them still edits text.
             If e.KeyData = (Keys.Delete) And txtKaniComment.Focused = False And txtComment.Focused = False And cmbEazyComment.Focused = False And cmbComment.Focused = False Then
@@ -286,34 +286,34 @@ Partial Public Class MainMaster
         ' Checked state.
         m_ControlLockEvent = True
 
-        g_EstMastUpdate = False
+        DefineCommon._EstMastUpdate = False
 
-        g_db = New DBImage(Nothing, Nothing)
+        DefineCommon._db = New DBImage(Nothing, Nothing)
 
         ' OpenBukkenDB closes and replaces the connection just created. It returns False when
         ' neither property table yields a row.
         If Not OpenBukkenDB() Then
             MsgBox("画像マスタの起動に失敗しました。" + vbCrLf + _
                    "指定された物件が見つかりませんでした。", MsgBoxStyle.Critical, "画像マスタ起動失敗")
-            g_db.DBClose()
-            g_db = Nothing
+            DefineCommon._db.DBClose()
+            DefineCommon._db = Nothing
             Exit Sub
         End If
 
         ' Any exception from here on is caught and dropped, and the form stays open with whatever
         ' had been set up.
         Try
-            ' The config and data ini names carry g_DreamUserNumber, while the environment ini and
+            ' The config and data ini names carry DefineCommon._DreamUserNumber, while the environment ini and
             ' window-position file carry the computer name.
-            g_SystemConfigFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + g_DreamUserNumber + "B_SysCfg.ini"
+            DefineCommon._SystemConfigFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + DefineCommon._DreamUserNumber + "B_SysCfg.ini"
 
-            g_SystemDataFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + g_DreamUserNumber + "B_SysDat.ini"
+            DefineCommon._SystemDataFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + DefineCommon._DreamUserNumber + "B_SysDat.ini"
 
-            g_SystemEnvironFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + SystemProperty.ComputerName + "B_SysEnv.ini"
+            DefineCommon._SystemEnvironFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + SystemProperty.ComputerName + "B_SysEnv.ini"
 
-            g_ImageTempDirectory = m_shlw.VBAddBackslash(m_shlw.VBAddBackslash(Application.StartupPath) + TempFilePath)
+            DefineCommon._ImageTempDirectory = m_shlw.VBAddBackslash(m_shlw.VBAddBackslash(Application.StartupPath) + TempFilePath)
 
-            g_EstUpdateFile = m_shlw.VBAddBackslash(Application.StartupPath) + g_DreamUnName + "imgupd.txt"
+            DefineCommon._EstUpdateFile = m_shlw.VBAddBackslash(Application.StartupPath) + DefineCommon._DreamUnName + "imgupd.txt"
 
             SystemProperty.WinPosPath = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + SystemProperty.ComputerName + "SystemImageWinDat.xml"
 
@@ -324,7 +324,7 @@ Partial Public Class MainMaster
             ' Tag, and Control_Init reads that Tag to decide whether the RoomDraw menu shows.
             gImageObj = New ImageObject
             With gImageObj
-                .SymbolIndex = g_DreamBukkenSyubetu
+                .SymbolIndex = DefineCommon._DreamBukkenSyubetu
                 .DRAWSourcePath = DrawFilePath
                 .JPEGSourcePath = JpegFilePath
                 .HTMLSourcePath = HtmlFilePath
@@ -355,7 +355,7 @@ Partial Public Class MainMaster
             Me.pnlFrame.VerticalScroll.LargeChange = 210
             Me.pnlFrame.VerticalScroll.SmallChange = 210
 
-            Me.Text = "画像編集マスタ [ 物件番号:" + g_DreamBukkenNo + " ]"
+            Me.Text = "画像編集マスタ [ 物件番号:" + DefineCommon._DreamBukkenNo + " ]"
 
 
             ' その他初期化
@@ -375,7 +375,7 @@ Partial Public Class MainMaster
         'ReadOnlyの場合は、特定のコントロールを隠す
 
 
-        If g_DreamEditMode = 2 Then
+        If DefineCommon._DreamEditMode = 2 Then
             Panel1.Enabled = False
 
             登録ToolStripMenuItem.Visible = False
@@ -417,15 +417,15 @@ Partial Public Class MainMaster
                 strTableName = "B_不要物件"
             End If
 
-            dtMains = g_db.GetDreamMst(strTableName)
+            dtMains = DefineCommon._db.GetDreamMst(strTableName)
             If dtMains.Rows.Count <> 0 Then
                 Using dv As New DataView(dtMains)
                     ' ToString on DBNull gives an empty string, which Val turns into 0, as it does
                     ' any non-numeric text.
-                    g_DreamBukkenClass = CInt(Val(dv(0)("物件分類").ToString() & ""))       '2012/03/06  対応分
-                    g_DreamBukkenOption = CInt(Val(dv(0)("公開オプション").ToString() & "")) '2012/03/06  対応分
-                    g_DreamBukkenHpOpen = CBool(dv(0)("HP公開").ToString & "")
-                    g_DreamBukkenSyubetu = CInt(Val(dv(0)("種別").ToString() & ""))
+                    DefineCommon._DreamBukkenClass = CInt(Val(dv(0)("物件分類").ToString() & ""))       '2012/03/06  対応分
+                    DefineCommon._DreamBukkenOption = CInt(Val(dv(0)("公開オプション").ToString() & "")) '2012/03/06  対応分
+                    DefineCommon._DreamBukkenHpOpen = CBool(dv(0)("HP公開").ToString & "")
+                    DefineCommon._DreamBukkenSyubetu = CInt(Val(dv(0)("種別").ToString() & ""))
                 End Using
 
                 LoadBukkenDB = True
@@ -443,32 +443,32 @@ Partial Public Class MainMaster
         Dim ipcls As IniProfile
 
         'システム共通の設定データ
-        Using ipcfg As New IniProfile(g_SystemConfigFile)
+        Using ipcfg As New IniProfile(DefineCommon._SystemConfigFile)
             With ipcfg
                 ' ジャンルファイル表示登録モード (0:従来どおりリストボックスに登録する / 1:フォルダ一覧で選択された項目に自動で登録する)
                 .ApplicationName = "Option"
                 .KeyName = "FolderRegMode"
                 ' Defaults when a key is absent: FolderRegMode 0, ImageGraphic 0, Delay 1000 ms
                 ' and AllFiles 0.
-                g_FolderRegMode = .GetInteger(0)
+                DefineCommon._FolderRegMode = .GetInteger(0)
 
                 ' 画像登録メニュー表示
                 .KeyName = "ImageGraphic"
-                g_ImageGraphic = .GetInteger(0)
+                DefineCommon._ImageGraphic = .GetInteger(0)
             End With
         End Using
 
         'システム一般の設定データ
-        ipcls = New IniProfile(g_SystemDataFile)
+        ipcls = New IniProfile(DefineCommon._SystemDataFile)
         Using ipcls
             With ipcls
                 '画像
                 .ApplicationName = "Plan"
                 .KeyName = "Delay"
-                g_PlanDelay = .GetInteger(1000)     '間取図生成後、何ミリ秒待機してから画像変換を行なうかを指定
+                DefineCommon._PlanDelay = .GetInteger(1000)     '間取図生成後、何ミリ秒待機してから画像変換を行なうかを指定
 
                 '間取りデフォルト値セット
-                oPlanDraw.Delay = g_PlanDelay       '間取生成ディレイ時間
+                oPlanDraw.Delay = DefineCommon._PlanDelay       '間取生成ディレイ時間
                 ' Tag keeps IsInstall. A value of "False" hides the RoomDraw menu here and in the
                 ' mode handlers.
                 oPlanDraw.Tag = oPlanDraw.IsInstall
@@ -476,8 +476,8 @@ Partial Public Class MainMaster
                 ' 画像・フォルダドロップ時の許容拡張子ロード
                 .ApplicationName = "ImageExtension"
                 .KeyName = "AllFiles"
-                ' g_AllFiles is handed to the image dialog as AllowAllFiles.
-                g_AllFiles = .GetInteger(0)
+                ' DefineCommon._AllFiles is handed to the image dialog as AllowAllFiles.
+                DefineCommon._AllFiles = .GetInteger(0)
             End With
         End Using
     End Sub
@@ -490,8 +490,8 @@ Partial Public Class MainMaster
         m_ControlLockEvent = True
 
         ' 操作モード
-        g_ImageSelectMode = SELECT_MODE.PHOTO_ID
-        If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+        DefineCommon._ImageSelectMode = SELECT_MODE.PHOTO_ID
+        If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
             rdbMode1.Checked = True
             rdbMode1.BackColor = Color.SkyBlue
         Else
@@ -500,12 +500,12 @@ Partial Public Class MainMaster
         End If
 
         'マスタモード
-        g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then '登録/閲覧
+        DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then '登録/閲覧
             rdTorokuMode1.Checked = True
             rdTorokuMode1.BackColor = Color.SkyBlue
 
-            If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID And g_ImageSelectMode = SELECT_MODE.MADORI_ID And oPlanDraw.Tag <> "False" Then
+            If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID And DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID And oPlanDraw.Tag <> "False" Then
                 RoomDrawToolStripMenuItem.Visible = True
             Else
                 RoomDrawToolStripMenuItem.Visible = False
@@ -520,6 +520,24 @@ Partial Public Class MainMaster
         txtComment.MaxLength = 50
 
         m_ControlLockEvent = False
+    End Sub
+
+    ''' <summary>
+    ''' コントロール内マウスクリック時の処理
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub ControlMouseDownEvent(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' Right clicks are ignored as in ControlMouseUpEvent, which would not stop Timer2 for them.
+        If e.Button = MouseButtons.Right Then Exit Sub
+
+        m_MousePoint = e.Location
+        m_UC = DirectCast(sender, ucImageBox)
+        ' ControlMouseUpEvent works out the target itself only while this is -1.
+        m_BlockNum = -1
+        m_UC.BringToFront()
+        Me.Timer2.Start()
     End Sub
 
     ''' <summary>
@@ -669,7 +687,7 @@ Partial Public Class MainMaster
 
         strMoveImageset = ""
         blnResult = False
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
 
             ' MoveStartIndex and MoveEndIndex are 0-based cell numbers. The +1 below turns them
             ' into the 1-based display orders that SrchPictureFolder takes.
@@ -687,7 +705,7 @@ Partial Public Class MainMaster
                 Dim DstOrder As Long = 0
 
                 ' ソートされてたらコード変換
-                InitOrder = gImageObj.SrchPictureFolder(g_ImageSelectMode, MoveEndIndex + 1)
+                InitOrder = gImageObj.SrchPictureFolder(DefineCommon._ImageSelectMode, MoveEndIndex + 1)
 
                 If MoveStartIndex > MoveEndIndex Then
                     intStep = -1
@@ -702,8 +720,8 @@ Partial Public Class MainMaster
 
                     NextOrder = ToOrder + intStep
 
-                    InitOrder = gImageObj.SrchPictureFolder(g_ImageSelectMode, ToOrder)
-                    DstOrder = gImageObj.SrchPictureFolder(g_ImageSelectMode, NextOrder)
+                    InitOrder = gImageObj.SrchPictureFolder(DefineCommon._ImageSelectMode, ToOrder)
+                    DstOrder = gImageObj.SrchPictureFolder(DefineCommon._ImageSelectMode, NextOrder)
 
                     ' A folder number of 0 on either side stops the move at once. Steps already
                     ' made stay written.
@@ -733,7 +751,7 @@ Partial Public Class MainMaster
                 End While
 
                 If blnResult Then
-                    g_EstMastUpdate = True
+                    DefineCommon._EstMastUpdate = True
                     ' Any successful step leaves at least two folder numbers in the list.
                     ' ImageSelectRefresh reloads only the boxes with those numbers.
                     m_refIndex = Split(strMoveImageset, ",")
@@ -789,7 +807,7 @@ Partial Public Class MainMaster
 
         Panel1.Width = pnlFrame.Width
         '移動モードの場合
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
             ' Move mode hides the edit panel and status strip and gives their height to the frame.
             Panel1.Visible = False
             StatusStrip1.Visible = False
@@ -806,7 +824,7 @@ Partial Public Class MainMaster
         StatusStrip1.BringToFront()
         StatusStrip1.Width = Me.Width
         MenuStrip1.Width = Me.Width
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
             Me.Height = MenuStrip1.Height + pnlFrame.Top + pnlFrame.Height
         Else
             Me.Height = MenuStrip1.Height + Panel1.Top + Panel1.Height + StatusStrip1.Height + 5
@@ -842,6 +860,25 @@ Partial Public Class MainMaster
 
         picMoveRegion.Image = bm
 
+    End Sub
+
+    ''' <summary>
+    ''' コントロール座標初期化
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub InitContorol()
+        ' One rectangle per cell, row by row as MoveCompulsion's Renban counts them. Each box sits
+        ' m_CorrectionValue inside the grid lines drawn by InitStaticControl, so the first cell
+        ' runs from (7,7) to (257,207) for a 250×200 box and the next starts 264 further on.
+        ReDim m_UcCoordinates(m_Col * m_Row - 1)
+        For i As Integer = 0 To m_UcCoordinates.Length - 1
+            With m_UcCoordinates(i)
+                .P1 = New Point((i Mod m_Col) * (m_Control_X + m_CorrectionValue * 2) + m_CorrectionValue, (i \ m_Col) * (m_Control_Y + m_CorrectionValue * 2) + m_CorrectionValue)
+                .P2 = New Point(.P1.X + m_Control_X, .P1.Y + m_Control_Y)
+                .Width = m_Control_X
+                .Height = m_Control_Y
+            End With
+        Next
     End Sub
 
     ''' <summary>
@@ -1122,9 +1159,9 @@ Code_ExitProc:
 
         Try
             'データベース再初期化 #3921
-            If g_db IsNot Nothing Then
-                g_db.DBClose()
-                g_db = Nothing
+            If DefineCommon._db IsNot Nothing Then
+                DefineCommon._db.DBClose()
+                DefineCommon._db = Nothing
                 OpenBukkenDB()
             End If
 
@@ -1133,7 +1170,7 @@ Code_ExitProc:
                 m_dtImage = Nothing
             End If
 
-            m_dtImage = g_db.GetImageMst(CType(g_ImageSelectMode, Integer), "ASC")
+            m_dtImage = DefineCommon._db.GetImageMst(CType(DefineCommon._ImageSelectMode, Integer), "ASC")
 
             ' The progress dialog is shown only when there is something to load. An empty table
             ' goes straight to the empty grid.
@@ -1220,16 +1257,16 @@ Code_ExitProc:
 
         ' rowCount is the number of stored images of this kind. It is the progress total in
         ' registration mode.
-        Dim rowCount As Integer = CInt(g_db.GetImageCount(CType(g_ImageSelectMode, Integer)))
+        Dim rowCount As Integer = CInt(DefineCommon._db.GetImageCount(CType(DefineCommon._ImageSelectMode, Integer)))
         ' Count starts as the highest display order, not the number of rows, so in photo mode the
         ' grid is sized to reach the last order even when earlier ones are empty.
-        Dim Count As Integer = CInt(g_db.GetMaxImageOrder(CType(g_ImageSelectMode, Integer)))
+        Dim Count As Integer = CInt(DefineCommon._db.GetMaxImageOrder(CType(DefineCommon._ImageSelectMode, Integer)))
         Console.WriteLine("取得数：" & Count)
         Dim intCnt As Long = 0
 
         blnResult = False
 
-        If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+        If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
             RowColSet(5)
         Else
             RowColSet(Count)
@@ -1278,8 +1315,8 @@ Code_ExitProc:
                         imageMember = CLng(Val(dv(0)("画像公開").ToString() & ""))
 
                         '新しいIMAGEパス検索
-                        lngImagePath = gImageObj.SrchPictureFolder(g_ImageSelectMode, i + 1)
-                        strImageFullPath = gImageObj.ImagePath(g_DreamBukkenNo, lngImagePath, g_DreamBukkenClass, imageKind, imageMember)
+                        lngImagePath = gImageObj.SrchPictureFolder(DefineCommon._ImageSelectMode, i + 1)
+                        strImageFullPath = gImageObj.ImagePath(DefineCommon._DreamBukkenNo, lngImagePath, DefineCommon._DreamBukkenClass, imageKind, imageMember)
 
                         ' A row whose file is missing is treated like an empty cell, with no memo
                         ' and no path.
@@ -1292,7 +1329,7 @@ Code_ExitProc:
                         m_ImageBox(i).ImageIndex = lngImagePath
                         m_ImageBox(i).ImageBoxPath = strImageFullPath
                     Else
-                        lngImagePath = gImageObj.SrchPictureFolder(g_ImageSelectMode, i + 1)
+                        lngImagePath = gImageObj.SrchPictureFolder(DefineCommon._ImageSelectMode, i + 1)
                         m_ImageBox(i).ImageIndex = lngImagePath
                     End If
                 End Using
@@ -1301,7 +1338,7 @@ Code_ExitProc:
 
             ' In registration mode, Count becomes the number of cells that have a file. 0 means
             ' nothing is shown and the empty grid is built instead.
-            If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
+            If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
                 Count = 0
                 blnImagekind = True
                 For i = 0 To m_ImageBox.Length - 1
@@ -1324,7 +1361,7 @@ Code_ExitProc:
                 Dim iCnt As Integer = 0
                 Dim iMax As Integer = 0
                 Dim strOrder As Integer = 1
-                If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
+                If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
                     iMax = rowCount
                 Else
                     iMax = m_ImageBox.Length
@@ -1349,7 +1386,7 @@ Code_ExitProc:
                     m_DynamicUC(iCnt) = New ucImageBox
                     m_DynamicUC(iCnt).Tag = iCnt.ToString
 
-                    If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+                    If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
                         m_DynamicUC(iCnt).ImageName = "間取" + (i + 1).ToString
                     Else
                         m_DynamicUC(iCnt).ImageName = "写真" + (i + 1).ToString
@@ -1457,7 +1494,7 @@ Code_ExitProc:
 
         Try
             '画像環境マスタ取得
-            Using ipcls As New IniProfile(g_SystemEnvironFile)
+            Using ipcls As New IniProfile(DefineCommon._SystemEnvironFile)
                 With ipcls
                     .ApplicationName = "ImageFolder"
 
@@ -1560,7 +1597,7 @@ Code_ExitProc:
         imageOrderNumber = 0
         imageOrderNumber = gImageObj.Photo_OrderNumber(m_DynamicUC(index).ImageIndex)
         ' m_dtImage is replaced with this image's single row and handed to the dialog.
-        m_dtImage = g_db.GetSelectImageData(g_ImageSelectMode, imageOrderNumber)
+        m_dtImage = DefineCommon._db.GetSelectImageData(DefineCommon._ImageSelectMode, imageOrderNumber)
         InfoBoxWrite(m_dtImage, imageInfo)
 
         If imageInfo.ImageMastHpOpen = 1 Then
@@ -1574,44 +1611,44 @@ Code_ExitProc:
             intMember = 0
         End If
 
-        If g_DreamBukkenClass = 2 Then  'メンバー物件の強制処理（全員閲覧可能）
+        If DefineCommon._DreamBukkenClass = 2 Then  'メンバー物件の強制処理（全員閲覧可能）
             intMember = 1
-        ElseIf g_DreamBukkenClass = 3 Then  'ユーザー物件の強制処理（全員閲覧不可）
+        ElseIf DefineCommon._DreamBukkenClass = 3 Then  'ユーザー物件の強制処理（全員閲覧不可）
             intHpOpen = False
             intMember = 0
         End If
 
         ' 画像入れ替え時の確認用
-        strTempFile = gImageObj.ImagePathString(g_DreamBukkenNo, g_DreamBukkenClass, m_DynamicUC(index).ImageIndex, imageInfo)
+        strTempFile = gImageObj.ImagePathString(DefineCommon._DreamBukkenNo, DefineCommon._DreamBukkenClass, m_DynamicUC(index).ImageIndex, imageInfo)
 
         Using fmp As New frmImageShow
             With fmp
                 .ImageIndex = m_DynamicUC(index).ImageIndex
-                .BukkenSymbol = g_DreamBukkenSyubetu
-                .BukkenNo = CType(g_DreamBukkenNo, Long)
-                .BukkenClass = g_DreamBukkenClass
+                .BukkenSymbol = DefineCommon._DreamBukkenSyubetu
+                .BukkenNo = CType(DefineCommon._DreamBukkenNo, Long)
+                .BukkenClass = DefineCommon._DreamBukkenClass
                 .BukkenHpUp = intHpOpen
                 .BukkenMember = intMember
                 .dtImage = m_dtImage
-                .TempDirectory = g_ImageTempDirectory
+                .TempDirectory = DefineCommon._ImageTempDirectory
                 .InitDirectory = strImgTempPath
                 .OutputDirectory = strImgTempPath
 
-                ' A box with a file opens for viewing or editing, view-only when g_DreamEditMode
+                ' A box with a file opens for viewing or editing, view-only when DefineCommon._DreamEditMode
                 ' is 2. An empty box opens to add a new image, with the allowed file types taken
-                ' from g_AllFiles.
+                ' from DefineCommon._AllFiles.
                 If m_DynamicUC(index).ImageMemo <> "" Then
-                    If g_DreamEditMode = 2 Then
+                    If DefineCommon._DreamEditMode = 2 Then
                         .ShowType = ImageDefine.ImageShowMode.LoadOnly
                     Else
                         .ShowType = ImageDefine.ImageShowMode.LoadEditable
                     End If
                 Else
                     .ShowType = ImageDefine.ImageShowMode.NewOpen
-                    .AllowAllFiles = g_AllFiles
+                    .AllowAllFiles = DefineCommon._AllFiles
                 End If
 
-                If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+                If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
                     Dim dtTimeBefore As DateTime
                     Dim dtTimeAfter As DateTime
                     Do
@@ -1623,7 +1660,7 @@ Code_ExitProc:
                         If .ShowDialog = ImageDefine.ImageShowResult.RoomDraw Then
                             ' PlanExists is called here for its side effect of pointing oPlanDraw
                             ' at this slot's plan and image paths.
-                            PlanExists(CType(g_DreamBukkenNo, Long), m_DynamicUC(index).ImageIndex, g_DreamBukkenClass, intHpOpen, intMember)
+                            PlanExists(CType(DefineCommon._DreamBukkenNo, Long), m_DynamicUC(index).ImageIndex, DefineCommon._DreamBukkenClass, intHpOpen, intMember)
 
                             Me.Hide()
                             With oPlanDraw
@@ -1640,7 +1677,7 @@ Code_ExitProc:
                                         Exit Do
                                     End If
 
-                                    g_EstMastUpdate = True
+                                    DefineCommon._EstMastUpdate = True
                                     LoadImageData()
                                     Exit Do
                                 End If
@@ -1655,7 +1692,7 @@ Code_ExitProc:
                     Dim Status = .ShowDialog()
                     ' In photo mode the list is reloaded only after Delete or Save.
                     If (Status = ImageDefine.ImageShowResult.Delete) Or Status = ImageDefine.ImageShowResult.Save Then
-                        g_EstMastUpdate = True
+                        DefineCommon._EstMastUpdate = True
                         LoadImageData()
                     ElseIf Status = ImageDefine.ImageShowResult.Error Then
                         MsgBox("画面表示終了時に何かしらの問題が発生しました。" + vbCrLf + _
@@ -1734,7 +1771,7 @@ Code_ExitProc:
         imageOrderNumber = gImageObj.Photo_OrderNumber(m_DynamicUC(i).ImageIndex)
         ' The panel is compared with the stored row on HP publication, member flag, comment and
         ' short comment. Any difference asks the user before continuing.
-        m_dtImage = g_db.GetSelectImageData(g_ImageSelectMode, imageOrderNumber)
+        m_dtImage = DefineCommon._db.GetSelectImageData(DefineCommon._ImageSelectMode, imageOrderNumber)
 
         InfoBoxWrite(m_dtImage, imageInfo)
 
@@ -1831,7 +1868,7 @@ Code_ExitProc:
         End If
 
         ' キーコントロール状態
-        If g_DreamEditMode <> 2 Then
+        If DefineCommon._DreamEditMode <> 2 Then
             If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
                 blnShiftKey = True
             ElseIf (Control.ModifierKeys And Keys.Control) = Keys.Control Then
@@ -1887,7 +1924,7 @@ Code_ExitProc:
         Me.btnRefresh.Enabled = True
         Me.btnRefresh2.Enabled = True
 
-        If g_DreamEditMode = 2 Then
+        If DefineCommon._DreamEditMode = 2 Then
             Panel1.Enabled = False
         Else
             If intSelectCount >= 1 Then
@@ -1905,7 +1942,7 @@ Code_ExitProc:
 
             m_DynamicUC(index).Select()
             imageOrderNumber2 = gImageObj.Photo_OrderNumber(m_DynamicUC(index).ImageIndex)
-            m_dtImage = g_db.GetSelectImageData(g_ImageSelectMode, imageOrderNumber2)
+            m_dtImage = DefineCommon._db.GetSelectImageData(DefineCommon._ImageSelectMode, imageOrderNumber2)
             InfoBoxWrite(m_dtImage, imageinfo2)
 
             With imageinfo2
@@ -1955,11 +1992,11 @@ Code_ExitProc:
 
         ' Option 2 locks the member flag and option 3 locks both flags. These run after the
         ' enabling above, so they take effect.
-        If g_DreamBukkenOption = 2 Then
+        If DefineCommon._DreamBukkenOption = 2 Then
             Me.chkOption.Enabled = False
         End If
 
-        If g_DreamBukkenOption = 3 Then
+        If DefineCommon._DreamBukkenOption = 3 Then
             Me.chkHpOpen.Enabled = False
             Me.chkOption.Enabled = False
         End If
@@ -2120,9 +2157,9 @@ Code_ExitProc:
 
             '切り替え時の種別
             If strModeText = "写真" Then
-                g_ImageSelectMode = SELECT_MODE.PHOTO_ID
+                DefineCommon._ImageSelectMode = SELECT_MODE.PHOTO_ID
             Else
-                g_ImageSelectMode = SELECT_MODE.MADORI_ID
+                DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID
             End If
 
             ' 前のを消す
@@ -2135,8 +2172,8 @@ Code_ExitProc:
 
             ' The RoomDraw menu shows only in floor-plan registration mode and only when
             ' oPlanDraw.Tag is not "False".
-            If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID _
-               And g_ImageSelectMode = SELECT_MODE.MADORI_ID _
+            If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID _
+               And DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID _
                And oPlanDraw.Tag <> "False" Then   '2014/12/22 追加：間取アプリ無いときは登録間取操作メニューも隠蔽
                 RoomDrawToolStripMenuItem.Visible = True
             Else
@@ -2182,7 +2219,7 @@ Code_ExitProc:
 
         Try
             '移動先の状態に関わらず、登録対象がなかったら処理は行わない
-            lngImgCnt = imgDB.GetImageCount(g_ImageSelectMode)
+            lngImgCnt = imgDB.GetImageCount(DefineCommon._ImageSelectMode)
             If lngImgCnt = 0 Then
                 bnoImg = True
             End If
@@ -2203,7 +2240,7 @@ Code_ExitProc:
         Try
 
             ' ロック状態は処理しない
-            If m_ControlLockEvent = False And g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
+            If m_ControlLockEvent = False And DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
                 intSelectCount = ControlSelectCheck()
                 If intSelectCount <> -1 Then
                     If ControlChangeCheck(intSelectCount) = True Then
@@ -2236,9 +2273,9 @@ Code_ExitProc:
 
             ' 切り替え時の種別
             If strModeText = "移動" Then
-                g_ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID
+                DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID
             Else
-                g_ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID
+                DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID
             End If
 
             ModeVisible()
@@ -2256,7 +2293,7 @@ Code_ExitProc:
     Private Sub ModeVisible()
         ' In move mode, adding, drawing, deleting, selecting and dropping files are all disabled,
         ' so dragging is the only action left.
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then
             登録ToolStripMenuItem.Enabled = False
             RoomDrawToolStripMenuItem.Enabled = False
             削除ToolStripMenuItem.Enabled = False
@@ -2296,7 +2333,7 @@ Code_ExitProc:
     End Sub
 
     Private Sub 登録ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 登録ToolStripMenuItem.Click
-        If g_ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then Exit Sub
+        If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.MOVE_ID Then Exit Sub
 
         Dim srcFile As String = String.Empty
         Dim strInitDirectory As String = String.Empty
@@ -2332,7 +2369,7 @@ Code_ExitProc:
         Try
             ' The highest stored image number decides the slot for the new image, and
             ' SrchPictureFolder maps it to that slot's folder number.
-            imgCount = imgDB.GetMaxImageNumber(CType(g_ImageSelectMode, Integer))
+            imgCount = imgDB.GetMaxImageNumber(CType(DefineCommon._ImageSelectMode, Integer))
         Catch ex As Exception
             Throw ex
         Finally
@@ -2344,7 +2381,7 @@ Code_ExitProc:
         End Try
 
 
-        If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+        If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
             ' In floor-plan mode, a maximum of 5 ends here without a message.
             If imgCount = 5 Then
                 Exit Sub
@@ -2354,13 +2391,13 @@ Code_ExitProc:
             intCurrentIndex = imgCount
         End If
 
-        strFolderNo = gImageObj.SrchPictureFolder(g_ImageSelectMode, intCurrentIndex)
+        strFolderNo = gImageObj.SrchPictureFolder(DefineCommon._ImageSelectMode, intCurrentIndex)
 
         'メンバー・HP公開デフォルト設定を行う
         'オプション読み込み
         'メンバーのデフォルト値設定を行なう
 
-        gImageObj.ReadDefaultOpen(g_SystemDataFile, g_ImageSelectMode, strResult, strResultMember)
+        gImageObj.ReadDefaultOpen(DefineCommon._SystemDataFile, DefineCommon._ImageSelectMode, strResult, strResultMember)
 
         ' ReadDefaultOpen reads per-slot defaults for HP publication and member viewing. A code of
         ' "1" for this folder means on.
@@ -2380,9 +2417,9 @@ Code_ExitProc:
 
         ' The property option overrides the ini defaults: option 2 forces member viewing, and
         ' option 3 forces unpublished and general.
-        If g_DreamBukkenOption = 2 Then 'メンバー物件の強制処理（全員閲覧可能）
+        If DefineCommon._DreamBukkenOption = 2 Then 'メンバー物件の強制処理（全員閲覧可能）
             lngMember = 1
-        ElseIf g_DreamBukkenOption = 3 Then 'ユーザー物件の強制処理（全員閲覧不可）
+        ElseIf DefineCommon._DreamBukkenOption = 3 Then 'ユーザー物件の強制処理（全員閲覧不可）
             strHpOpen = False
             lngMember = 0
         End If
@@ -2390,24 +2427,24 @@ Code_ExitProc:
         ' 初期表示パス
         strFolder = GetSelectedImagePath(CType(strFolderNo, Integer))
 
-        m_dtImage = g_db.GetImageMst(g_ImageSelectMode, "ASC")
+        m_dtImage = DefineCommon._db.GetImageMst(DefineCommon._ImageSelectMode, "ASC")
         Using fmp As New frmImageShow
             With fmp
                 .ImageIndex = strFolderNo
-                .BukkenSymbol = g_DreamBukkenSyubetu
-                .BukkenNo = CType(g_DreamBukkenNo, Long)
-                .BukkenClass = g_DreamBukkenClass
+                .BukkenSymbol = DefineCommon._DreamBukkenSyubetu
+                .BukkenNo = CType(DefineCommon._DreamBukkenNo, Long)
+                .BukkenClass = DefineCommon._DreamBukkenClass
                 .BukkenHpUp = strHpOpen
                 .BukkenMember = lngMember
                 .dtImage = m_dtImage
-                .TempDirectory = g_ImageTempDirectory
+                .TempDirectory = DefineCommon._ImageTempDirectory
                 .InitDirectory = strFolder
                 .OutputDirectory = strFolder
                 .ShowType = ImageDefine.ImageShowMode.NewOpen
-                .AllowAllFiles = g_AllFiles
+                .AllowAllFiles = DefineCommon._AllFiles
                 Dim Status = .ShowDialog
                 If (Status = ImageDefine.ImageShowResult.Delete) Or Status = ImageDefine.ImageShowResult.Save Then
-                    g_EstMastUpdate = True
+                    DefineCommon._EstMastUpdate = True
                     LoadImageData()
                     FileStatusBarUpdate()
                 ElseIf Status = ImageDefine.ImageShowResult.Error Then
@@ -2458,7 +2495,7 @@ Code_ExitProc:
         End If
 
         Try
-            imgCount = imgDB.GetMaxImageNumber(CType(g_ImageSelectMode, Integer))
+            imgCount = imgDB.GetMaxImageNumber(CType(DefineCommon._ImageSelectMode, Integer))
         Catch ex As Exception
             Throw ex
         Finally
@@ -2469,7 +2506,7 @@ Code_ExitProc:
 
         End Try
 
-        If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+        If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
             ' A maximum of 5 or more refuses the drawing tool with a message.
             If imgCount >= 5 Then
                 MsgBox("間取4が登録されている場合、これ以上登録する事はできません。" + vbCrLf + _
@@ -2481,13 +2518,13 @@ Code_ExitProc:
             intCurrentIndex = imgCount
         End If
 
-        strFolderNo = gImageObj.SrchPictureFolder(g_ImageSelectMode, intCurrentIndex)
+        strFolderNo = gImageObj.SrchPictureFolder(DefineCommon._ImageSelectMode, intCurrentIndex)
 
         'メンバー・HP公開デフォルト設定を行う
         'オプション読み込み
         'メンバーのデフォルト値設定を行なう
 
-        gImageObj.ReadDefaultOpen(g_SystemDataFile, g_ImageSelectMode, strResult, strResultMember)
+        gImageObj.ReadDefaultOpen(DefineCommon._SystemDataFile, DefineCommon._ImageSelectMode, strResult, strResultMember)
 
         strOption = gImageObj.ReturnCodeNum(strResult, strFolderNo)
         If strOption = "1" Then
@@ -2503,9 +2540,9 @@ Code_ExitProc:
             lngMember = 0
         End If
 
-        If g_DreamBukkenOption = 2 Then 'メンバー物件の強制処理（全員閲覧可能）
+        If DefineCommon._DreamBukkenOption = 2 Then 'メンバー物件の強制処理（全員閲覧可能）
             lngMember = 1
-        ElseIf g_DreamBukkenOption = 3 Then 'ユーザー物件の強制処理（全員閲覧不可）
+        ElseIf DefineCommon._DreamBukkenOption = 3 Then 'ユーザー物件の強制処理（全員閲覧不可）
             intHpOpen = False
             lngMember = 0
         End If
@@ -2515,7 +2552,7 @@ Code_ExitProc:
 
         blnExists = False
 
-        blnExists = PlanExists(CType(g_DreamBukkenNo, Long), strFolderNo, g_DreamBukkenClass, intHpOpen, lngMember)
+        blnExists = PlanExists(CType(DefineCommon._DreamBukkenNo, Long), strFolderNo, DefineCommon._DreamBukkenClass, intHpOpen, lngMember)
 
         With oPlanDraw
             '間取図起動
@@ -2535,12 +2572,12 @@ Code_ExitProc:
                 ' empty comments and the default flags.
                 ipma.ImageRecordWrite(True)
 
-                strImageTemp = gImageObj.ImagePath(CType(g_DreamBukkenNo, Long), strFolderNo, g_DreamBukkenClass, intHpOpen, lngMember)
+                strImageTemp = gImageObj.ImagePath(CType(DefineCommon._DreamBukkenNo, Long), strFolderNo, DefineCommon._DreamBukkenClass, intHpOpen, lngMember)
 
                 ' Jpeg変換（あれば）
                 PlanConvertPicture(strImageTemp)
 
-                g_EstMastUpdate = True
+                DefineCommon._EstMastUpdate = True
                 LoadImageData()
 
             End If
@@ -2779,7 +2816,7 @@ Code_ExitProc:
         '2012/03/06
         'コントロール解放
         If intMode = IMAGESELECT_GROUP.All Or intMode = IMAGESELECT_GROUP.Reverse Then
-            If g_DreamEditMode <> 2 Then
+            If DefineCommon._DreamEditMode <> 2 Then
                 Panel1.Enabled = True
             End If
             Me.txtKaniComment.Enabled = False
@@ -2812,11 +2849,11 @@ Code_ExitProc:
 
         Me.chkOption.Checked = False
 
-        If g_DreamBukkenOption = 2 Then
+        If DefineCommon._DreamBukkenOption = 2 Then
             Me.chkOption.Checked = True
             Me.chkOption.Enabled = False
         End If
-        If g_DreamBukkenOption = 3 Then
+        If DefineCommon._DreamBukkenOption = 3 Then
             Me.chkHpOpen.Checked = False
             Me.chkOption.Checked = False
             Me.chkHpOpen.Enabled = False
@@ -2867,7 +2904,7 @@ Code_ExitProc:
 
                     ' 更新する
                     If .ChangeImageDatas() = True Then
-                        g_EstMastUpdate = True
+                        DefineCommon._EstMastUpdate = True
                         '更新完了
                         Me.ToolStripStatusLabel3.Text = "変更が完了しました。再表示を行います。"
                     End If
@@ -2935,7 +2972,7 @@ Code_ExitProc:
         Try
             '写ったデータベースの更新対象だけ変更する
             OpenBukkenDB()
-            dt = g_db.GetImageMst(CType(g_ImageSelectMode, Integer), "ASC")
+            dt = DefineCommon._db.GetImageMst(CType(DefineCommon._ImageSelectMode, Integer), "ASC")
 
             If dt.Rows.Count <> 0 Then
                 strImageFilter = String.Empty
@@ -2959,9 +2996,9 @@ Code_ExitProc:
                             ' 一覧を差し替える
                             Using dv As New DataView(dt)
 
-                                strImageFilter = "物件番号=" + g_DreamBukkenNo
+                                strImageFilter = "物件番号=" + DefineCommon._DreamBukkenNo
 
-                                If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+                                If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
                                     ' 種類 is 1 for floor plans and 2 for photos.
                                     strImageFilter += " AND 種類=1"
                                 Else
@@ -2980,7 +3017,7 @@ Code_ExitProc:
                                         imageKind = True
                                     End If
                                     imageMember = CLng(Val(dv(0)("画像公開").ToString() & ""))
-                                    strImagePath = gImageObj.ImagePath(CType(g_DreamBukkenNo, Long), m_DynamicUC(j).ImageIndex, g_DreamBukkenClass, imageKind, imageMember)
+                                    strImagePath = gImageObj.ImagePath(CType(DefineCommon._DreamBukkenNo, Long), m_DynamicUC(j).ImageIndex, DefineCommon._DreamBukkenClass, imageKind, imageMember)
                                     ' If the row or the file is missing, the box gets an empty
                                     ' path and shows no image.
                                     If Not File.Exists(strImagePath) Then
@@ -3043,7 +3080,7 @@ Code_ExitProc:
                     .ChangeNumber = imgCtl
                     '削除処理
                     If .SelectImageDelete Then
-                        g_EstMastUpdate = True
+                        DefineCommon._EstMastUpdate = True
                         Me.ToolStripStatusLabel3.Text = "削除が完了しました。再表示を行います。"
                     End If
                     '再表示
@@ -3072,7 +3109,7 @@ Code_ExitProc:
         If dt Is Nothing Then
             With info
                 .ImageMastID = -1
-                .ImageMastBukkenNo = CType(g_DreamBukkenNo, Long)
+                .ImageMastBukkenNo = CType(DefineCommon._DreamBukkenNo, Long)
                 .ImageEOF = 0
             End With
             Exit Sub
@@ -3085,7 +3122,7 @@ Code_ExitProc:
                 ' With several rows, the last one wins. With none, info is left untouched.
                 For Each dr As DataRow In dt.Rows
                     .ImageMastID = CType(dr("ID").ToString, Long)
-                    .ImageMastBukkenNo = CType(g_DreamBukkenNo, Long)
+                    .ImageMastBukkenNo = CType(DefineCommon._DreamBukkenNo, Long)
                     .ImageMastSyurui = CType(dr("種類").ToString, Long)
                     .ImageMastOrder = CType(dr("表示順").ToString, Long)
                     If CType(dr("公開").ToString, Long) = 0 Then
@@ -3375,7 +3412,7 @@ Code_ExitProc:
         lngImgCnt = 0
 
         Try
-            lngImgCnt = imgDB.GetMaxImageNumber(CType(g_ImageSelectMode, Integer))
+            lngImgCnt = imgDB.GetMaxImageNumber(CType(DefineCommon._ImageSelectMode, Integer))
         Catch ex As Exception
             Throw ex
         Finally
@@ -3387,7 +3424,7 @@ Code_ExitProc:
         End Try
 
 
-        If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+        If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
 
             ' In floor-plan mode, a maximum of 5 or more refuses the drop with a message.
             If lngImgCnt >= 5 Then
@@ -3433,7 +3470,7 @@ Code_ExitProc:
         strExt = System.Guid.NewGuid().ToString
         If fileCount > 0 Then
 
-            ImgFolderPath = g_ImageTempDirectory & PREVIEW_FOLDER & strExt & "_" & IKKATU_FOLDER
+            ImgFolderPath = DefineCommon._ImageTempDirectory & PREVIEW_FOLDER & strExt & "_" & IKKATU_FOLDER
             If Not System.IO.Directory.Exists(ImgFolderPath) Then
                 ' フォルダが無ければ作る
                 System.IO.Directory.CreateDirectory(ImgFolderPath)
@@ -3443,7 +3480,7 @@ Code_ExitProc:
             imk = New ImageMaker
             With imk
                 .DropFilePath = ImgArraytemp
-                .TempDirectory = g_ImageTempDirectory
+                .TempDirectory = DefineCommon._ImageTempDirectory
 
                 ' メッセージ用イベント
                 ProgressShow()
@@ -3471,7 +3508,7 @@ Code_ExitProc:
 
 
         ' ====================================================================
-        If g_ImageSelectMode = SELECT_MODE.MADORI_ID Then
+        If DefineCommon._ImageSelectMode = SELECT_MODE.MADORI_ID Then
 
             ' Example: with a maximum of 3, dropping 3 files gives 3 - 1 + 3 = 5 and is refused,
             ' while dropping 2 gives 4 and is allowed.
@@ -3503,7 +3540,7 @@ Code_ExitProc:
 
         ' 更新あり？
         If blnReturn = True Then
-            g_EstMastUpdate = True
+            DefineCommon._EstMastUpdate = True
         End If
 
         Dim tempFolder As String = String.Empty

@@ -55,7 +55,7 @@ Public Class Utils
     '''COMオブジェクトの解放
     ''' </summary>
     Public Shared Sub ReleaseComObject(ByVal obj As Object)
-        If Not (obj Is Nothing) Then
+        If Not (obj Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(obj) Then
             System.Runtime.InteropServices.Marshal.ReleaseComObject(obj)
         End If
         obj = Nothing

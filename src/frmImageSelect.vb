@@ -419,6 +419,20 @@ Public Class frmImageSelect
     End Function
 
     ''' <summary>
+    ''' コントロールマウスダウンイベント
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub ControlMouseDownEvent(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        _MousePoint = e.Location
+        _UC = CType(sender, ucImageBox)
+        _UC.BringToFront()
+        'タイマー開始
+        Me.Timer2.Start()
+    End Sub
+
+    ''' <summary>
     ''' コントロールマウスムーブイベント
     ''' </summary>
     ''' <param name="sender"></param>
@@ -683,6 +697,25 @@ Public Class frmImageSelect
         ' The bitmap is not disposed here because picMoveRegion keeps displaying it.
         Me.picMoveRegion.Image = drawBitmap
 
+    End Sub
+
+    ''' <summary>
+    ''' コントロール座標初期化
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub InitContorol()
+        ' One rectangle per cell, row by row as MoveCompulsion's index counts them. Each thumbnail
+        ' sits _CorrectionValue inside the grid lines drawn by InitStaticControl, so the first
+        ' cell is (10,10)-(260,210) for a 250×200 thumbnail and the next starts 270 further on.
+        ReDim _UcCoordinates(_Col * _Row - 1)
+        For i As Integer = 0 To _UcCoordinates.Length - 1
+            With _UcCoordinates(i)
+                .P1 = New System.Drawing.Point((i Mod _Col) * (_Control_X + _CorrectionValue * 2) + _CorrectionValue, (i \ _Col) * (_Control_Y + _CorrectionValue * 2) + _CorrectionValue)
+                .P2 = New System.Drawing.Point(.P1.X + _Control_X, .P1.Y + _Control_Y)
+                .Width = _Control_X
+                .Height = _Control_Y
+            End With
+        Next
     End Sub
 
     ''' <summary>

@@ -72,6 +72,9 @@ Partial Public Class frmImageShow
     Public Property m_Comment As String
     Public Property m_EazyComment As String
     Public Property dtImage As Data.DataTable
+    ''' <summary>
+    ''' Decides whether a file dropped on the image is opened.
+    ''' </summary>
     Public Property ShowType As ImageDefine.ImageShowMode
 
     ''' <summary>
@@ -243,8 +246,7 @@ Partial Public Class frmImageShow
             ' テンポラリファイルの生成
             _temporaryFile = Utils.AddBackslashEndsWith(TempDirectory, "\") & Guid.NewGuid.ToString & ".jpg"
             ' システムデータファイルの保存場所
-            _systemDataFile = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & "B_system\" & _
-                Replace("B_SysDat@SelectNumber@.ini", "@SelectNumber@", DefineCommon._DreamUserNumber)
+            _systemDataFile = DefineCommon._SystemDataFile
             Read()
             ' プロパティ取得モードの場合
             If ShowType = ImageDefine.ImageShowMode.GetExif Then
@@ -376,6 +378,48 @@ Partial Public Class frmImageShow
         _commentSettingTool.OwnerForm = Nothing
         _resizeSettingTool.OwnerForm = Nothing
         _secretSettingTool.OwnerForm = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Write の逆。各ツールの設定を読み、続けて ImageProperty のキーを読む。
+    ''' </summary>
+    Private Sub Read()
+        Logger.LogWrite(Me.Name & ".Read", Logger.MessageType.Debug, Nothing)
+        Using profile = New IniProfile(_systemDataFile)
+            Try
+                With profile
+                    _saveOptionTool.Read(profile)
+                    _resizeTool.Read(profile)
+                    _rotateTool.Read(profile)
+                    _secretTool.Read(profile)
+                    _commentTool.Read(profile)
+                    _commentSettingTool.Read(profile)
+                    _resizeSettingTool.Read(profile)
+                    _secretSettingTool.Read(profile)
+                    .ApplicationName = "ImageProperty"
+                    .KeyName = "ShowRuler"
+                    rulerMenuItem.Checked = .GetBoolean(False)
+                    .KeyName = "GridSpan"
+                    spanToolUpDown.Value = .GetInteger(10)
+                    .KeyName = "ShowGrid"
+                    gridMenuItem.Checked = .GetBoolean(False)
+                    .KeyName = "ShowToolTip"
+                    _showTooltip = .GetBoolean(False)
+                    .KeyName = "PanWindow.Left"
+                    _panLocation.X = .GetInteger(0)
+                    .KeyName = "PanWindow.Top"
+                    _panLocation.Y = .GetInteger(0)
+                    .KeyName = "PanWindow.Size"
+                    _panSize = .GetInteger(200)
+                    .KeyName = "ShowPanWindow"
+                    panMenuItem.Checked = .GetBoolean(False)
+                End With
+                InitPanWindow()
+            Catch ex As Exception
+                Logger.LogWrite(Me.Name & ".Read", Logger.MessageType.Err, ex)
+                Throw ex
+            End Try
+        End Using
     End Sub
 
     ''' <summary>

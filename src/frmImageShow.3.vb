@@ -299,6 +299,32 @@ Partial Public Class frmImageShow
 	End Sub
 
 
+	Protected Friend Sub Undo()
+		Logger.LogWrite(Name & ".Undo", Logger.MessageType.Debug)
+
+		'現在のイメージをリドゥバッファへ退避し、アンドゥバッファのイメージへ戻す
+		ClearHandle(_redoHandle)
+		_redoHandle = CopyHandle(mainImageKit.ImageHandle)
+		RestoreHandle(_undoHandle)
+
+		_imageChanged = True
+		Disp(_showMode, _zoomRatio)
+	End Sub
+
+
+	Protected Friend Sub Redo()
+		Logger.LogWrite(Name & ".Redo", Logger.MessageType.Debug)
+
+		'現在のイメージをアンドゥバッファへ退避し、リドゥバッファのイメージへ進める
+		ClearHandle(_undoHandle)
+		_undoHandle = CopyHandle(mainImageKit.ImageHandle)
+		RestoreHandle(_redoHandle)
+
+		_imageChanged = True
+		Disp(_showMode, _zoomRatio)
+	End Sub
+
+
 	Private Sub refreshMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles refreshMenuItem.Click
 		Logger.LogWrite(Name & ".refreshMenuItem_Click", Logger.MessageType.Debug)
 

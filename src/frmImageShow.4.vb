@@ -5,6 +5,62 @@ Partial Public Class frmImageShow
 
 #Region " File method "
 
+    ''' <summary>
+    ''' 画像ファイルを開く
+    ''' </summary>
+    ''' <param name="fileName">開くファイルの名前(空の場合はファイル選択ダイアログで選択)</param>
+    ''' <param name="selectedPage">
+    ''' 開こうとしているファイルが多ページファイルであった場合に開くべきページ番号(0基底)
+    ''' -1を指定した場合、ページ選択画面を表示してページを選択
+    ''' </param>
+    ''' <returns>成否</returns>
+    Private Function Open(ByVal fileName As String, Optional ByVal selectedPage As Short = -1) As Boolean
+        Logger.LogWrite(Me.Name + ".Open" +
+            String.Format("-fileName {0}, selectedPage {1}", fileName, selectedPage),
+            Logger.MessageType.Debug, Nothing)
+        Dim ikFile As IMAGEKIT7Lib.File = Nothing
+        Try
+            If fileName = String.Empty Then
+                'ファイルオープンダイアログを開き操作者にパスを選択してもらう
+                fileName = Me.OpenDialogIk7(Me._openExt)
+                If fileName = String.Empty Then Return False
+            End If
+
+            If Not Me.OpenFromFile(fileName) Then Return False
+            ikFile = Me.mainImageKit.File
+            ' 多ページファイルはページ未指定ならページ選択画面で選択し、そのページを開き直す
+            If ikFile.FileMaxPage > 1 Then
+                If selectedPage = -1 Then selectedPage = Me.SelectMultiPage(fileName)
+                If selectedPage < 0 Then Return False
+                If Not Me.OpenFromFile(fileName, selectedPage) Then Return False
+            End If
+
+            With Me.mainImageKit
+                Me._originalFile = fileName
+                Me._selectedPage = selectedPage
+                ' アンドゥー・リドゥーを初期化
+                Me.ClearHandle(Me._undoHandle)
+                Me.ClearHandle(Me._redoHandle)
+                ' 読込時のイメージ(元へ戻す用)と元データ(元データから処理する用)を保持
+                Me.ClearHandle(Me._originalHandle)
+                Me._originalHandle = Me.CopyHandle(.ImageHandle)
+                Me._originalSize = New Size(.ImageWidth, .ImageHeight)
+                Me.ClearHandle(Me._sourceHandle)
+                Me._sourceHandle = Me.CopyHandle(.ImageHandle)
+                Me._sourceSize = Me._originalSize
+            End With
+            Return True
+        Catch ex As Exception
+            Logger.LogWrite(Me.Name + ".Open", Logger.MessageType.Err, ex)
+            MessageBox.Show("ファイルオープン時にエラーが発生しました。" + ControlChars.CrLf + ex.Message,
+                            "ファイルオープンエラー",
+                            MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return False
+        Finally
+            Utils.ReleaseComObject(ikFile)
+        End Try
+    End Function
+
     Private Function OpenFromFile(ByVal fileName As String, Optional ByVal pageNo As Short = 0, Optional ByVal exifOpenOnly As Boolean = False) As Boolean
         Logger.LogWrite(Me.Name + ".OpenFromFile" +
             String.Format("-fileName {0}, pageNo {1}, exifOpenOnly {2}",

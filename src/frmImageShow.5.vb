@@ -593,6 +593,46 @@ Partial Public Class frmImageShow
         End Try
     End Function
 
+    '/▽縦横の解像度が異なる画像を同じ解像度に補正する(読み出しはファイルオープン時に行う)
+    Private Sub OpenAdjustDpi()
+        Dim methodName As String = Me.Name & ".OpenAdjustDpi"
+        Logger.LogWrite(methodName, Logger.MessageType.Debug, Nothing)
+        With Me.mainImageKit
+            .LayerNo = -1
+            ' Equal dpi, or a dpi of 0 on either axis, leaves the image unchanged.
+            If .Xdpi = .Ydpi Or .Xdpi = 0 Or .Ydpi = 0 Then Exit Sub
+
+            Dim w As Long = .ImageWidth, h As Long = .ImageHeight, dpi As Integer, ratio As Double
+
+            If .Xdpi > .Ydpi Then
+                dpi = .Xdpi
+                ratio = .Xdpi / .Ydpi
+                h = CInt(h * ratio)
+                If h > 4096 Then
+                    w = CInt(w * (w / h))
+                    h = 4096
+                End If
+            Else
+                dpi = .Ydpi
+                ratio = .Ydpi / .Xdpi
+                w = CInt(w * ratio)
+                If w > 4096 Then
+                    h = CInt(h * (h / w))
+                    w = 4096
+                End If
+            End If
+
+            ' With source False, the resize works on the current image. _sourceHandle is then
+            ' refreshed so that later source-based resizes start from the corrected image.
+            If Me.Resizing(w, h, False) Then
+                .Xdpi = dpi : .Ydpi = dpi : .SetDpi()
+                Me._sourceSize = New Size(.ImageWidth, .ImageHeight)
+                Me.ClearHandle(Me._sourceHandle)
+                Me._sourceHandle = Me.CopyHandle(.ImageHandle)
+            End If
+        End With
+    End Sub
+
     Protected Friend Function Resizing(ByVal width As Integer, ByVal height As Integer, ByVal source As Boolean) As Boolean
         Dim methodName As String = Me.Name & ".Resizing"
         Dim paramInfo As String = String.Format("-width {0}, height {1}, source {2}", width, height, source)

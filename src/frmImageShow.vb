@@ -94,19 +94,26 @@ Partial Public Class frmImageShow
     Protected Friend _originalFile As String
     Protected Friend _originalHandle As Integer
     Protected Friend _originalSize As Size
+    ''' <summary>元データハンドル</summary>
     Protected Friend _sourceHandle As Integer
     Protected Friend _sourceSize As Size
+    ''' <summary>アンドゥバッファハンドル</summary>
     Protected Friend _undoHandle As Integer
+    ''' <summary>リドゥバッファハンドル</summary>
     Protected Friend _redoHandle As Integer
     Protected Friend _escapeEditHandle As Integer
+    ''' <summary>表示モード</summary>
     Protected Friend _showMode As IKM.DispModeConstants
+    ''' <summary>表示倍率</summary>
     Protected Friend _zoomRatio As Double
     Protected Friend _zoomCount As Integer
+    ''' <summary>処理状態</summary>
     Protected Friend _processStatus As ImageDefine.ProcessStatusType
     Protected Friend _selectedPage As Short
     Protected Friend _imageNewOpend As Boolean
     Protected Friend _imageChanged As Boolean
     Protected Friend _loadedExif As Boolean
+    ''' <summary>矩形選択キャンセルフラグ</summary>
     Protected Friend _rectDrawCancel As Boolean
     Protected Friend _closeCancel As Boolean
     Protected Friend _openExt As String
@@ -120,21 +127,68 @@ Partial Public Class frmImageShow
     '------------------------------
     '凌駕の転用用変数
     '------------------------------------------------------------------------------
+    ''' <summary>拡大画像表示ポインター = m_index</summary>
     Public m_index As Long
     Public m_symbol As Long
+    ''' <summary>表示する区画Noを代入 = m_Number</summary>
     Public m_Number As Long
+    ''' <summary> 写真のカテゴリを代入 = m_Class </summary>
     Public m_Class As Long
+    ''' <summary>物件の場所 uploadfolder/training_staff/member</summary>
     Public m_Member As Long
 
     '------------------------------------------------------------------------------
     '                <!-- ***** Constructor & Destructor ***** -->
     '------------------------------------------------------------------------------
 
+    Public Sub New()
+        ' この呼び出しは、Windows フォーム デザイナで必要です。
+        InitializeComponent()
+
+        ' InitializeComponent() 呼び出しの後で初期化を追加します。
+        ' 表示モード(デザイナでチェック済みの 100% に合わせる)
+        _showMode = IKM.DispModeConstants.imgShowZoom
+        _zoomRatio = 1
+        _zoomCount = 8
+        _openExt = "jpg;jpeg;bmp;png;pcx;fpx;tif;tiff;gif"
+        _saveExt = "jpg"
+        ' グリッド間隔(ツールバーのラベルの後ろに置く)
+        spanToolUpDown = New ToolStripNumericUpDown With {.Name = "spanToolUpDown", .Minimum = 1, .Maximum = 4096}
+        ToolStrip1.Items.Add(spanToolUpDown)
+        ' 画像編集ツール(表示時に ImageToolVisible が toolPanel へ載せる)
+        _compassTool = New ImageCompassTool With {.OwnerForm = Me}
+        _effectTool = New ImageEffectTool With {.OwnerForm = Me}
+        _qrcodeTool = New ImageQRCodeTool With {.OwnerForm = Me}
+        _resizeTool = New ImageResizeTool With {.OwnerForm = Me}
+        _resizeSettingTool = New ImageResizeSettingTool With {.OwnerForm = Me}
+        _rotateTool = New ImageRotateTool With {.OwnerForm = Me}
+        _saveOptionTool = New ImageSaveOptionTool With {.OwnerForm = Me}
+        _secretTool = New ImageSecretTool With {.OwnerForm = Me}
+        _secretSettingTool = New ImageSecretSettingTool With {.OwnerForm = Me}
+        _stampTool = New ImageStampTool With {.OwnerForm = Me}
+        _trimTool = New ImageTrimTool With {.OwnerForm = Me}
+        _commentTool = New ImageCommentTool With {.OwnerForm = Me}
+        _commentSettingTool = New ImageCommentSettingTool With {.OwnerForm = Me}
+        ' イベントハンドラーの追加
+        AddHandler Me.Load, AddressOf Me.frmImageShow_Load
+        AddHandler Me.Resize, AddressOf Me.frmImageShow_Resize
+        AddHandler Me.FormClosing, AddressOf Me.frmImageShow_FormClosing
+        AddHandler Me.FormClosed, AddressOf Me.frmImageShow_FormClosed
+        AddHandler Me.Disposed, AddressOf Me.frmImageShow_Disposed
+        Me.AddEventHandler()
+    End Sub
+
     ' 起動モード
     ' 呼び出し元への結果渡し
+    ''' <summary>
+    ''' Set to RoomDraw just before the floor-plan button closes the form.
+    ''' </summary>
     Private _dialogResult As ImageDefine.ImageShowResult
     ' ファイル名
     ' EXIF Use
+    ''' <summary>
+    ''' Together with _exifParam, gates the Shift+Ctrl+C location display.
+    ''' </summary>
     Private _isExif As Boolean
     Private _exifParam As ExifGpsParam
     ' 状態保持用パス
@@ -143,6 +197,10 @@ Partial Public Class frmImageShow
     Private _compassTool As ImageCompassTool
 
     ' Image Class Constructor (Effect)
+    ''' <summary>
+    ''' The progress handler tests each tool for membership in toolPanel. The trim and watermark
+    ''' tools also receive the mouse selection.
+    ''' </summary>
     Private _effectTool As ImageEffectTool
 
     ' Image Class Constructor (QRcode)
