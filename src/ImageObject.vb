@@ -22,7 +22,7 @@ Public Class ImageObject
     ''' Field initializers run in declaration order, so m_shlw must stay declared above this line,
     ''' or this call would run on Nothing. All other source paths are appended to this base path.
     ''' </summary>
-    Dim m_APLSourcePath As String = m_shlw.VBAddBackslash(Application.StartupPath)
+    Dim m_APLSourcePath As String = m_shlw.VBAddBackslash(SystemProperty.AppPath)
 
 
     'グローバル変数({2}オンラインオフラインのフォルダ分けに必要な変数)

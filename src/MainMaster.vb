@@ -305,17 +305,17 @@ Partial Public Class MainMaster
         Try
             ' The config and data ini names carry DefineCommon._DreamUserNumber, while the environment ini and
             ' window-position file carry the computer name.
-            DefineCommon._SystemConfigFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + DefineCommon._DreamUserNumber + "B_SysCfg.ini"
+            DefineCommon._SystemConfigFile = m_shlw.VBAddBackslash(SystemProperty.AppPath) + "B_system\" + DefineCommon._DreamUserNumber + "B_SysCfg.ini"
 
-            DefineCommon._SystemDataFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + DefineCommon._DreamUserNumber + "B_SysDat.ini"
+            DefineCommon._SystemDataFile = m_shlw.VBAddBackslash(SystemProperty.AppPath) + "B_system\" + DefineCommon._DreamUserNumber + "B_SysDat.ini"
 
-            DefineCommon._SystemEnvironFile = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + SystemProperty.ComputerName + "B_SysEnv.ini"
+            DefineCommon._SystemEnvironFile = m_shlw.VBAddBackslash(SystemProperty.AppPath) + "B_system\" + SystemProperty.ComputerName + "B_SysEnv.ini"
 
-            DefineCommon._ImageTempDirectory = m_shlw.VBAddBackslash(m_shlw.VBAddBackslash(Application.StartupPath) + TempFilePath)
+            DefineCommon._ImageTempDirectory = m_shlw.VBAddBackslash(m_shlw.VBAddBackslash(SystemProperty.AppPath) + TempFilePath)
 
-            DefineCommon._EstUpdateFile = m_shlw.VBAddBackslash(Application.StartupPath) + DefineCommon._DreamUnName + "imgupd.txt"
+            DefineCommon._EstUpdateFile = m_shlw.VBAddBackslash(SystemProperty.AppPath) + DefineCommon._DreamUnName + "imgupd.txt"
 
-            SystemProperty.WinPosPath = m_shlw.VBAddBackslash(Application.StartupPath) + "B_system\" + SystemProperty.ComputerName + "SystemImageWinDat.xml"
+            SystemProperty.WinPosPath = m_shlw.VBAddBackslash(SystemProperty.AppPath) + "B_system\" + SystemProperty.ComputerName + "SystemImageWinDat.xml"
 
             WindowPosition.InitDataSet()
             WindowPosition.ReadWindowPosition(Me)
@@ -1514,9 +1514,9 @@ Code_ExitProc:
 
             ' An empty entry, or any error reading the ini, falls back to the temp image folder
             ' under the application directory.
-            Return IIf(strImgDir <> "", strImgDir, m_shlw.VBAddBackslash(Application.StartupPath) + gImageObj.TEMPSourcePath)
+            Return IIf(strImgDir <> "", strImgDir, m_shlw.VBAddBackslash(SystemProperty.AppPath) + gImageObj.TEMPSourcePath)
         Catch ex As Exception
-            Return m_shlw.VBAddBackslash(Application.StartupPath) + gImageObj.TEMPSourcePath
+            Return m_shlw.VBAddBackslash(SystemProperty.AppPath) + gImageObj.TEMPSourcePath
         End Try
     End Function
 

@@ -26,3 +26,45 @@ Public Module TestData
         Return folder
     End Function
 End Module
+
+''' <summary>
+''' Answers every message box that the program shows while it lives, and keeps their texts.
+''' </summary>
+Public Class MessageBoxAnswer
+    Implements IDisposable
+
+    Public ReadOnly Texts As New List(Of String)
+    Private ReadOnly _answer As DialogResult
+    Private ReadOnly _timer As New Timer With {.Interval = 100}
+
+    Public Sub New(Optional answer As DialogResult = DialogResult.OK)
+        _answer = answer
+        AddHandler _timer.Tick, AddressOf AnswerBoxes
+        _timer.Start()
+    End Sub
+
+    Private Sub AnswerBoxes(sender As Object, e As EventArgs)
+        For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If box.GetType().Name = "MessageBoxForm" AndAlso box.Visible Then
+                Texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+                box.DialogResult = _answer
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _timer.Dispose()
+    End Sub
+End Class
+
+Public Module UiPump
+    ''' <summary>Lets the forms run until the condition holds, for at most ten seconds.</summary>
+    Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim limit As Date = Now.AddSeconds(10)
+        Do Until condition() OrElse Now > limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return condition()
+    End Function
+End Module
