@@ -3,7 +3,7 @@
  * to KERNEL32.DLL with a dllmap in app.config. Mono passes the strings as UTF-8.
  * Ini files: section and key names match without regard to case; a missing file, section or key
  * gives the default; a write creates the file, section and key; a NULL key deletes the section and
- * a NULL value deletes the key. */
+ * a NULL value deletes the key. The program writes paths with backslashes: they are read as '/'. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -13,10 +13,19 @@
 
 typedef struct { char **lines; int count; } IniText;
 
+/* The file name with '/' for each backslash. */
+static const char *unix_path(const char *path)
+{
+    static char buf[4096];
+    snprintf(buf, sizeof buf, "%s", path);
+    for (char *c = buf; *c; c++) if (*c == '\\') *c = '/';
+    return buf;
+}
+
 static void ini_load(const char *path, IniText *t)
 {
     char buf[8192];
-    FILE *f = fopen(path, "rb");
+    FILE *f = fopen(unix_path(path), "rb");
     t->lines = NULL; t->count = 0;
     if (!f) return;
     while (fgets(buf, sizeof buf, f)) {
@@ -137,7 +146,7 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
         added = malloc(strlen(key) + strlen(value) + 2);
         sprintf(added, "%s=%s", key, value);
     }
-    FILE *f = fopen(file, "wb");
+    FILE *f = fopen(unix_path(file), "wb");
     if (!f) { ini_free(&t); free(added); return 0; }
     for (int i = 0; i < t.count; i++) {
         if (i >= from && i < to) {

@@ -1,11 +1,11 @@
-Imports System.IO
 Imports ImageMaster
 
 Public Class IniProfileTests
 
     <Fact>
     Public Sub ValuesAreWrittenReadAndDefaulted()
-        Dim file As String = Path.Combine(NewProgramFolder(), "B_system", "1B_SysDat.ini")
+        ' Written as the program writes its paths, with backslashes.
+        Dim file As String = NewProgramFolder() & "\B_system\1B_SysDat.ini"
         Using ini As New IniProfile(file)
             ini.ApplicationName = "Resize"
             ini.KeyName = "Width"
