@@ -172,11 +172,12 @@ Public Class PlanRoomDraw
                 'RoomDraw3を起動する
                 Dim hProcess As New System.Diagnostics.Process
                 With hProcess.StartInfo
-                    ' Quoted so an install folder containing spaces still resolves to one
-                    ' file.
-                    .FileName = """" & m_InstallPath & "RoomDraw3.exe"""
+                    ' Not quoted: FileName is taken as one file, so an install folder containing
+                    ' spaces still resolves.
+                    .FileName = m_InstallPath & "RoomDraw3.exe"
                     .Arguments = "/RL"
-                    .WorkingDirectory = m_InstallPath
+                    ' Without the closing backslash, which Mono does not map when it changes folder.
+                    .WorkingDirectory = m_InstallPath.TrimEnd("\"c)
                 End With
                 hProcess.Start()
                 ' Blocks the calling thread until the program exits. Called on the UI thread,

@@ -1,0 +1,37 @@
+Imports System.IO
+Imports ImageMaster
+
+Public Class RoomDrawTests
+
+    ''' <summary>Registers the RoomDraw3 stand-in as the README says, from its build folder.</summary>
+    Private Shared Sub RegisterRoomDraw()
+        Dim exe As String = Path.Combine(RepoRoot, "stubs", "RoomDraw3", "bin", "Debug", "net48", "RoomDraw3.exe")
+        Using p As Process = Process.Start("mono", """" & exe & """ /register")
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RoomDrawRegistersANewFloorPlan()
+        Dim folder As String = NewProgramFolder()
+        RegisterRoomDraw()
+        Using answer As New MessageBoxAnswer(), form As New MainMaster()
+            form.Show()
+            Assert.True(WaitFor(Function() form.Text.Contains("1001")))
+            form.rdbMode1.PerformClick()
+            Assert.True(form.RoomDrawToolStripMenuItem.Available)
+            form.RoomDrawToolStripMenuItem.PerformClick()
+
+            Assert.True(File.Exists(Path.Combine(folder, "B_plan", "1", "k1001p1.zch")))
+            Assert.True(File.Exists(Path.Combine(folder, "B_Jpeg", "1", "k1001p1.jpg")))
+            Assert.False(File.Exists(Path.Combine(folder, "B_Jpeg", "1", "k1001p1.BMP")))
+            Using db As New DBImage(Nothing, Nothing)
+                Assert.Equal(1L, db.GetImageCount(DefineCommon.SELECT_MODE.MADORI_ID))
+                db.DBClose()
+            End Using
+            Assert.True(WaitFor(Function() form.pnlMoveRegion.Controls.OfType(Of ucImageBox)().Count() = 1))
+            Assert.Empty(answer.Texts)
+        End Using
+    End Sub
+
+End Class
