@@ -1940,7 +1940,6 @@ Code_ExitProc:
 
             imageOrderNumber2 = 0
 
-            m_DynamicUC(index).Select()
             imageOrderNumber2 = gImageObj.Photo_OrderNumber(m_DynamicUC(index).ImageIndex)
             m_dtImage = DefineCommon._db.GetSelectImageData(DefineCommon._ImageSelectMode, imageOrderNumber2)
             InfoBoxWrite(m_dtImage, imageinfo2)
@@ -2001,6 +2000,9 @@ Code_ExitProc:
             Me.chkOption.Enabled = False
         End If
         Me.Enabled = True
+        ' The clicked box takes the focus once the form is enabled again (a disabled form cannot
+        ' give it), so Ctrl+A and Delete reach the form after a click.
+        m_DynamicUC(index).Focus()
     End Sub
 
     ''' <summary>
@@ -2941,7 +2943,7 @@ Code_ExitProc:
                     If ImgCtl = String.Empty Then
                         ImgCtl = m_DynamicUC(intCnt).ImageIndex
                     Else
-                        ImgCtl = ImgCtl + "," + m_DynamicUC(intCnt).ImageIndex
+                        ImgCtl = ImgCtl & "," & m_DynamicUC(intCnt).ImageIndex
                     End If
                 End If
             End If
