@@ -138,18 +138,20 @@ Public Class MainMasterTests
     Public Sub KindAndModeButtonsSwitchTheGrid()
         AddImage(2, 1, 0, 0, "B_Jpeg\4\k1001p4.jpg")
         AddImage(2, 2, 0, 0, "B_Jpeg\5\k1001p5.jpg")
-        AddImage(1, 1, 0, 0, "B_Jpeg\1\k1001p1.jpg")
         Using form = Start(2)
             form.rdbMode1.PerformClick()
-            Assert.Equal({"間取1"}, Tiles(form).Select(Function(t) t.lblName.Text))
+            Assert.Empty(Tiles(form))
+            form.rdTorokuMode2.PerformClick()              ' no plan to move: stays in 登録
+            Assert.True(form.rdTorokuMode1.Checked)
+            Assert.True(form.Panel1.Visible)
+            form.rdbMode2.PerformClick()
+            Assert.Equal({"写真1", "写真2"}, Tiles(form).Select(Function(t) t.lblName.Text))
             form.rdTorokuMode2.PerformClick()
-            Assert.Equal(4, Tiles(form).Count)           ' every cell of the one plan row, for dragging
+            Assert.Equal(20, Tiles(form).Count)           ' every cell, for dragging
             Assert.False(form.Panel1.Visible)
             Assert.False(form.削除ToolStripMenuItem.Enabled)
-            form.rdbMode2.PerformClick()
-            Assert.Equal(20, Tiles(form).Count)
             form.rdTorokuMode1.PerformClick()
-            Assert.Equal({"写真1", "写真2"}, Tiles(form).Select(Function(t) t.lblName.Text))
+            Assert.Equal(2, Tiles(form).Count)
             Assert.True(form.削除ToolStripMenuItem.Enabled)
         End Using
     End Sub
