@@ -268,9 +268,10 @@ Partial Public Class MainMaster
     Private Sub MainMaster_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
             ' Delete removes images only when none of the four comment fields has focus, so Delete
-            ' inside them still edits text.
+            ' inside them still edits text. Mono's PerformClick also runs a hidden item (view-only
+            ' mode hides 削除), which .NET's does not, so Available is asked here.
             If e.KeyData = (Keys.Delete) And txtKaniComment.Focused = False And txtComment.Focused = False And cmbEazyComment.Focused = False And cmbComment.Focused = False Then
-                削除ToolStripMenuItem.PerformClick()
+                If 削除ToolStripMenuItem.Available Then 削除ToolStripMenuItem.PerformClick()
             End If
         End If
     End Sub

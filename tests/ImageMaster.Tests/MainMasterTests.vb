@@ -114,6 +114,11 @@ Public Class MainMasterTests
             Assert.False(form.ddlabel.Visible)
             ClickTile(Tiles(form)(0))
             Assert.False(form.Panel1.Enabled)
+            Using answer As New MessageBoxAnswer(DialogResult.OK)
+                Raise(form, "MainMaster_KeyUp", form, New KeyEventArgs(Keys.Delete))
+                Assert.Empty(answer.Texts)
+            End Using
+            Assert.True(File.Exists(Full("B_Jpeg\4\k1001p4.jpg")))
         End Using
     End Sub
 
