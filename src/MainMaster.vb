@@ -268,9 +268,10 @@ Partial Public Class MainMaster
     Private Sub MainMaster_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If DefineCommon._ImageMasterTrokuMode = IMAGE_TORKUMODE.TOROKU_ID Then
             ' Delete removes images only when none of the four comment fields has focus, so Delete
-            ' inside them still edits text.
+            ' inside them still edits text. Mono's PerformClick also runs a hidden item (view-only
+            ' mode hides 削除), which .NET's does not, so Available is asked here.
             If e.KeyData = (Keys.Delete) And txtKaniComment.Focused = False And txtComment.Focused = False And cmbEazyComment.Focused = False And cmbComment.Focused = False Then
-                削除ToolStripMenuItem.PerformClick()
+                If 削除ToolStripMenuItem.Available Then 削除ToolStripMenuItem.PerformClick()
             End If
         End If
     End Sub
@@ -1940,7 +1941,6 @@ Code_ExitProc:
 
             imageOrderNumber2 = 0
 
-            m_DynamicUC(index).Select()
             imageOrderNumber2 = gImageObj.Photo_OrderNumber(m_DynamicUC(index).ImageIndex)
             m_dtImage = DefineCommon._db.GetSelectImageData(DefineCommon._ImageSelectMode, imageOrderNumber2)
             InfoBoxWrite(m_dtImage, imageinfo2)
@@ -2001,6 +2001,9 @@ Code_ExitProc:
             Me.chkOption.Enabled = False
         End If
         Me.Enabled = True
+        ' The clicked box takes the focus once the form is enabled again (a disabled form cannot
+        ' give it), so Ctrl+A and Delete reach the form after a click.
+        m_DynamicUC(index).Focus()
     End Sub
 
     ''' <summary>
@@ -2941,7 +2944,7 @@ Code_ExitProc:
                     If ImgCtl = String.Empty Then
                         ImgCtl = m_DynamicUC(intCnt).ImageIndex
                     Else
-                        ImgCtl = ImgCtl + "," + m_DynamicUC(intCnt).ImageIndex
+                        ImgCtl = ImgCtl & "," & m_DynamicUC(intCnt).ImageIndex
                     End If
                 End If
             End If
