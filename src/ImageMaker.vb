@@ -1476,7 +1476,8 @@ Public Class ImageMaker
             Using multiImageForm As New frmMultiImage()
                 multiImageForm.FileName = fileName
 
-                If CInt(multiImageForm.ShowDlg()) = vbCancel Then
+                multiImageForm.ShowDlg()
+                If multiImageForm.DialogResult = DialogResult.Cancel Then
 
                     If multiImageForm.ErrorCode <> 0 Then
                         MessageBox.Show("ファイルオープン時にエラーが発生しました。" & vbCrLf & "エラーコード：" & multiImageForm.ErrorCode, "ファイルオープンエラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -3568,6 +3568,8 @@ Code_ExitProc:
     Private Sub Label3_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ddlabel.DragDrop
         Dim file_path As String()
         file_path = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
+        ' The path helpers (SystemControl) split at "\"; off Windows the paths come with "/".
+        file_path = Array.ConvertAll(file_path, Function(p) p.Replace(IO.Path.DirectorySeparatorChar, "\"c))
 
         m_DDImageFiles = file_path
 
