@@ -75,7 +75,8 @@ Namespace Global.RL3.Windows.Forms
 
             ' Show normally returns with the form up; if it timed out, give the form a last chance.
             WaitUntil(Function() IsFormUp() OrElse Not t.IsAlive)
-            InvokeOnForm(Sub(f) f.Close())
+            ' DialogResult ends the modal form; Mono's Close() is refused while another modal form (frmImageSelect) is active.
+            InvokeOnForm(Sub(f) f.DialogResult = DialogResult.Cancel)
 
             If t IsNot Thread.CurrentThread Then
                 t.Join(WaitTimeout)
