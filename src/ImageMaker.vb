@@ -1009,7 +1009,7 @@ Public Class ImageMaker
         i = 0
 
         ' 公開設定を取得
-        DefineCommon.gImageObj.ReadDefaultOpen(DefineCommon._SystemConfigFile, DefineCommon._ImageSelectMode, MakePathOpen, MakePath)
+        DefineCommon.gImageObj.ReadDefaultOpen(DefineCommon._SystemDataFile, DefineCommon._ImageSelectMode, MakePathOpen, MakePath)
 
         ' ドラッグドロップされた内容を1つずつ画像に作成し
         ' 添付フォルダに保存処理する

@@ -78,6 +78,17 @@ Public Class ImportTests
             Invoke(tile.picImage, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XSetInputFocus(display As IntPtr, window As IntPtr, revertTo As Integer, time As IntPtr) As Integer
+    End Function
+
+    ''' <summary>Gives the X focus to the form, as clicking into it does (Xvfb has no window manager to do it).</summary>
+    Private Shared Sub Focus(form As Form)
+        Dim display = Type.GetType("System.Windows.Forms.XplatUIX11, System.Windows.Forms").GetField("DisplayHandle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        XSetInputFocus(CType(display, IntPtr), form.Handle, 1, IntPtr.Zero)
+        WaitFor(Function() Form.ActiveForm Is form)
+    End Sub
+
     Private Shared Sub WriteIni(file As String, section As String, ParamArray keyValues As String())
         Using ini As New IniProfile(file)
             ini.ApplicationName = section
@@ -93,7 +104,7 @@ Public Class ImportTests
         Dim folder As String = NewProgramFolder()
         Dim a As String = MakeImage(Path.Combine(folder, "a.png"), 120, 90, Color.Red, Imaging.ImageFormat.Png)
         Dim b As String = MakeImage(Path.Combine(folder, "b.bmp"), 100, 80, Color.Blue, Imaging.ImageFormat.Bmp)
-        Dim jpg As Func(Of Integer, String) = Function(f) Path.Combine(folder, "B_Jpeg", f.ToString(), "k1001p" & f & ".jpg")
+        Dim jpg As Func(Of Integer, String) = Function(f) Path.Combine(folder, If(f = 5, "B_Html", "B_Jpeg"), f.ToString(), "k1001p" & f & ".jpg")
         Directory.CreateDirectory(Path.GetDirectoryName(jpg(4)))
         MakeImage(jpg(4), 50, 50, Color.Lime, Imaging.ImageFormat.Jpeg)
         Using db As New DBImage(Nothing, Nothing)
@@ -109,6 +120,7 @@ Public Class ImportTests
                                         Mouse(tileB, "OnMouseDown", 20, 20)
                                         Mouse(tileB, "OnMouseMove", 20 - tileB.Left + 10, 20)
                                         Mouse(tileB, "OnMouseUp", 20, 20)
+                                        Focus(dlg)
                                         dlg.chkToroku.Checked = True
                                         dlg.pbSave.PerformClick()
                                     End Sub
@@ -118,6 +130,7 @@ Public Class ImportTests
             WriteIni(DefineCommon._SystemDataFile, "SecretSet", "Set5", "1")
             WriteIni(DefineCommon._SystemDataFile, "ImageProperty", "SelectResize", "1", "SpecWidth", "60", "SpecHeight", "60", "SecretString", "ABC", "SecretOpacity", "100", "FontSize", "40")
             WriteIni(DefineCommon._SystemDataFile, "DefaultEasyComment", "ImageDef_k_4", "entrance")
+            WriteIni(DefineCommon._SystemDataFile, "Default", "Default_ImageHP", "010000000000000000000")
             driver.Start()
             Drop(form, {a, b})
             Assert.True(WaitFor(Function() File.Exists(jpg(6)) AndAlso form.Enabled))
@@ -136,6 +149,7 @@ Public Class ImportTests
             Dim rows = db.GetImageMst(2, "ASC").Rows
             Assert.Equal({1L, 2L, 3L}, rows.Cast(Of DataRow)().Select(Function(r) CLng(r("表示順"))).ToArray())
             Assert.Equal({"entrance", "", "old"}, rows.Cast(Of DataRow)().Select(Function(r) r("簡易コメント").ToString()).ToArray())
+            Assert.Equal({0L, 1L, 0L}, rows.Cast(Of DataRow)().Select(Function(r) CLng(r("公開"))).ToArray())
             db.DBClose()
         End Using
     End Sub
