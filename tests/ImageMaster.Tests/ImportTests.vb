@@ -213,4 +213,25 @@ Public Class ImportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PlanDropPastPlan4IsRefusedBeforeTheDialog()
+        Dim folder As String = NewProgramFolder()
+        Using db As New DBImage(Nothing, Nothing)
+            For order As Integer = 1 To 3
+                db.AddImageMst(New MstImageInfo With {.ImageMastBukkenNo = 1001, .ImageMastSyurui = 1, .ImageMastOrder = order, .ImageMastComment = "", .ImageMastEasyComment = ""})
+            Next
+            db.DBClose()
+        End Using
+        Dim files = {MakeImage(Path.Combine(folder, "a.png"), 40, 30, Color.Red, Imaging.ImageFormat.Png), MakeImage(Path.Combine(folder, "b.png"), 40, 30, Color.Blue, Imaging.ImageFormat.Png)}
+        Using answer As New MessageBoxAnswer(), form As New MainMaster()
+            form.Show()
+            Assert.True(WaitFor(Function() form.Text.Contains("物件番号:1001")))
+            form.rdbMode1.PerformClick()
+            Drop(form, files)
+            Assert.True(WaitFor(Function() answer.Texts.Count > 0))
+            Assert.StartsWith("登録枚数及び、移動した場合の間取の最大枚数を超えています。", answer.Texts(0))
+            Assert.Empty(Application.OpenForms.OfType(Of frmImageSelect)())
+        End Using
+    End Sub
+
 End Class
