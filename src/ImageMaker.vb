@@ -1009,7 +1009,7 @@ Public Class ImageMaker
         i = 0
 
         ' 公開設定を取得
-        DefineCommon.gImageObj.ReadDefaultOpen(DefineCommon._SystemConfigFile, DefineCommon._ImageSelectMode, MakePathOpen, MakePath)
+        DefineCommon.gImageObj.ReadDefaultOpen(DefineCommon._SystemDataFile, DefineCommon._ImageSelectMode, MakePathOpen, MakePath)
 
         ' ドラッグドロップされた内容を1つずつ画像に作成し
         ' 添付フォルダに保存処理する
@@ -1476,7 +1476,8 @@ Public Class ImageMaker
             Using multiImageForm As New frmMultiImage()
                 multiImageForm.FileName = fileName
 
-                If CInt(multiImageForm.ShowDlg()) = vbCancel Then
+                multiImageForm.ShowDlg()
+                If multiImageForm.DialogResult = DialogResult.Cancel Then
 
                     If multiImageForm.ErrorCode <> 0 Then
                         MessageBox.Show("ファイルオープン時にエラーが発生しました。" & vbCrLf & "エラーコード：" & multiImageForm.ErrorCode, "ファイルオープンエラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
