@@ -221,6 +221,7 @@ Partial Public Class frmImageShow
         Try
             '画像インデックス値
             _saveOptionTool.FileIndex = m_index
+            _commentTool.FileIndex = m_index
             'コメント記載対象画像種別
             _commentSettingTool.BukkenSyubetu = m_symbol
             'ファイル名を取得

@@ -3,7 +3,12 @@
  * to KERNEL32.DLL with a dllmap in app.config. Mono passes the strings as UTF-8.
  * Ini files: section and key names match without regard to case; a missing file, section or key
  * gives the default; a write creates the file, section and key; a NULL key deletes the section and
- * a NULL value deletes the key. */
+ * a NULL value deletes the key.
+ * Also the SHELL32.DLL function ShellExecuteEx (frmImageShow's プロパティ), mapped to this library
+ * with a dllmap for Shell32: the property sheet it asks for is a part of the Windows shell, so the
+ * stand-in says on stderr which verb was asked for which file. */
+#include <errno.h>
+#include <unistd.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -13,10 +18,20 @@
 
 typedef struct { char **lines; int count; } IniText;
 
+/* The program writes its paths the Windows way; here a backslash is a folder separator, as
+ * MONO_IOMAP takes it for the managed file calls. */
+static FILE *open_file(const char *path, const char *mode)
+{
+    char name[4096];
+    snprintf(name, sizeof name, "%s", path);
+    for (char *c = name; *c; c++) if (*c == '\\') *c = '/';
+    return fopen(name, mode);
+}
+
 static void ini_load(const char *path, IniText *t)
 {
     char buf[8192];
-    FILE *f = fopen(path, "rb");
+    FILE *f = open_file(path, "rb");
     t->lines = NULL; t->count = 0;
     if (!f) return;
     while (fgets(buf, sizeof buf, f)) {
@@ -137,7 +152,7 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
         added = malloc(strlen(key) + strlen(value) + 2);
         sprintf(added, "%s=%s", key, value);
     }
-    FILE *f = fopen(file, "wb");
+    FILE *f = open_file(file, "wb");
     if (!f) { ini_free(&t); free(added); return 0; }
     for (int i = 0; i < t.count; i++) {
         if (i >= from && i < to) {
@@ -152,5 +167,34 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
     fclose(f);
     ini_free(&t);
     free(added);
+    return 1;
+}
+
+/* SHELLEXECUTEINFO as the program declares it (frmImageShow.6.vb), laid out as C lays it out:
+ * 112 bytes with 64-bit pointers. Mono passes its strings as UTF-8. */
+typedef struct {
+    unsigned int cbSize, fMask;
+    void *hwnd;
+    const char *lpVerb, *lpFile, *lpParameters, *lpDirectory;
+    int nShow;
+    void *hInstApp, *lpIDList;
+    const char *lpClass;
+    void *hkeyClass;
+    unsigned int dwHotKey;
+    void *hIcon, *hProcess;
+} ShellExecuteInfo;
+
+/* As the shell does, fails (last error ERROR_INVALID_PARAMETER) on a structure of another size
+ * and (ERROR_FILE_NOT_FOUND) on a file that is not there; otherwise reports and succeeds. */
+int ShellExecuteEx(ShellExecuteInfo *info)
+{
+    char name[4096];
+    if (!info || info->cbSize != sizeof *info) { errno = 87; return 0; }
+    snprintf(name, sizeof name, "%s", info->lpFile ? info->lpFile : "");
+    for (char *c = name; *c; c++) if (*c == '\\') *c = '/';
+    if (!*name || access(name, F_OK) != 0) { errno = 2; return 0; }
+    fprintf(stderr, "ShellExecuteEx: %s %s\n", info->lpVerb ? info->lpVerb : "open", info->lpFile);
+    fflush(stderr);
+    info->hInstApp = (void *)42; /* above 32: success */
     return 1;
 }

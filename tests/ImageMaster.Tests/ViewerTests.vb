@@ -1,0 +1,353 @@
+Imports System.IO
+Imports System.Reflection
+Imports ImageMaster
+
+''' <summary>
+''' The image viewer (frmImageShow) as MainMaster opens it: from 登録 and from a double-clicked tile,
+''' modal, driven from a timer while it is open.
+''' </summary>
+Public Class ViewerTests
+
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>A JPEG of the given size written to path.</summary>
+    Private Shared Sub MakeJpeg(path As String, width As Integer, height As Integer)
+        Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
+        Using bmp As New Bitmap(width, height)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.SteelBlue)
+                g.FillEllipse(Brushes.Orange, 10, 10, width \ 2, height \ 2)
+            End Using
+            bmp.Save(path, Imaging.ImageFormat.Jpeg)
+        End Using
+    End Sub
+
+    ''' <summary>写真 order 1 of property 1001 (folder 4, not published): its file and its 画像マスタ row.</summary>
+    Private Shared Function SeedPhoto(folder As String) As String
+        Dim file As String = Path.Combine(folder, "B_Jpeg", "4", "k1001p4.jpg")
+        MakeJpeg(file, 400, 300)
+        Using db As New DBImage(Nothing, Nothing)
+            db.AddImageMst(New MstImageInfo With {.ImageMastBukkenNo = 1001, .ImageMastSyurui = 2, .ImageMastOrder = 1,
+                                                  .ImageMastComment = "外観", .ImageMastEasyComment = ""})
+            db.DBClose()
+        End Using
+        Return file
+    End Function
+
+    Private Shared Function PhotoRows() As DataTable
+        Using db As New DBImage(Nothing, Nothing)
+            Dim rows = db.GetImageMst(2)
+            db.DBClose()
+            Return rows
+        End Using
+    End Function
+
+    ''' <summary>A program folder as installed (with B_Temp), the command line the program was started with, and MainMaster shown with its grid.</summary>
+    Private Shared Function StartMain(Optional editMode As Integer = 0) As MainMaster
+        Dim folder As String = NewProgramFolder()
+        Directory.CreateDirectory(Path.Combine(folder, "B_Temp"))
+        DefineCommon._DreamUserNumber = "1"
+        DefineCommon._DreamEditMode = editMode
+        CommandLineControl.cmbInfo = New CommandLineInfo()
+        SeedPhoto(folder)
+        Dim main As New MainMaster()
+        main.Show()
+        Assert.True(WaitFor(Function() main.Text.Contains("物件番号:1001") AndAlso Tiles(main).Length > 0))
+        Return main
+    End Function
+
+    Private Shared Function Tiles(main As MainMaster) As ucImageBox()
+        Dim boxes = TryCast(GetType(MainMaster).GetField("m_DynamicUC", Hidden).GetValue(main), ucImageBox())
+        Return If(boxes, New ucImageBox() {}).Where(Function(b) b IsNot Nothing AndAlso b.ImageMemo <> "").ToArray()
+    End Function
+
+    ''' <summary>Double-clicks the first tile as the user does; returns when the viewer it opens has closed.</summary>
+    Private Shared Sub DoubleClickTile(main As MainMaster)
+        GetType(MainMaster).GetMethod("ControlImageBoxDblClickEvent", Hidden).Invoke(main,
+            New Object() {Tiles(main)(0), New MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0)})
+    End Sub
+
+    ''' <summary>Runs action once on the viewer when it is shown with its image; then, unless the action closed it, closes it.</summary>
+    Private Shared Function OnViewer(action As Action(Of frmImageShow)) As Timer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                Dim viewer = Application.OpenForms.OfType(Of frmImageShow)().FirstOrDefault()
+                If viewer Is Nothing OrElse Not viewer.Visible OrElse Not viewer.CanProcessing() Then Return
+                t.Stop()
+                action(viewer)
+            End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>
+    ''' Answers the next file dialog (the stand-in's open or save dialog) as a user does: types the
+    ''' path into its file-name box and presses Open/Save.
+    ''' </summary>
+    Private Shared Function AnswerFileDialog(fileName As String) As Timer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+                If dialog Is Nothing Then Return
+                t.Stop()
+                dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.Text = "").Text = fileName
+                dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+            End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>Edits the image's comment in the viewer's 画像コメント panel, as the user types it; returns the comment shown before.</summary>
+    Private Shared Function EditComment(viewer As frmImageShow, comment As String) As String
+        viewer.commentMenuItem.PerformClick()
+        Dim box = ShownTool(Of ImageCommentTool)(viewer).txtImageComment
+        EditComment = box.Text
+        box.Text = comment
+    End Function
+
+    Private Shared Function ShownTool(Of T As Control)(viewer As frmImageShow) As T
+        Return viewer.toolPanel.Controls.OfType(Of T)().Single()
+    End Function
+
+    <Fact>
+    Public Sub RegisterOpensTheViewerAndSaveWritesTheNextSlot()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            Dim source As String = Path.Combine(SystemProperty.AppPath, "new.jpg")
+            MakeJpeg(source, 640, 480)
+            Dim caption As String = Nothing
+            Using dialog = AnswerFileDialog(source),
+                  viewer = OnViewer(Sub(v)
+                                        caption = v.fileNameLabel.Text
+                                        v.saveMenuItem.PerformClick()
+                                    End Sub)
+                main.登録ToolStripMenuItem.PerformClick()
+            End Using
+            Assert.Equal("new.jpg", caption)
+            Dim saved As String = Path.Combine(SystemProperty.AppPath, "B_Jpeg", "5", "k1001p5.jpg")
+            Using img = Image.FromFile(saved)
+                Assert.Equal(640, img.Width)
+            End Using
+            Assert.Equal({1L, 2L}, PhotoRows().Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("表示順"))))
+            Assert.True(WaitFor(Function() Tiles(main).Any(Function(b) b.ImageIndex = 5)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickShowsTheImageAndSaveAfterAnEditRewritesFileAndRow()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            Dim file As String = Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg")
+            IO.File.SetLastWriteTime(file, Now.AddDays(-1))
+            Dim caption As String = Nothing, width As Integer, shownComment As String = Nothing
+            Using viewer = OnViewer(Sub(v)
+                                        caption = v.Text
+                                        width = v.mainImageKit.ImageWidth
+                                        shownComment = EditComment(v, "南側から")
+                                        Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
+                                        v.saveMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.Contains("写真1", caption)
+            Assert.Equal(400, width)
+            Assert.Equal("外観", shownComment)
+            Assert.True(IO.File.GetLastWriteTime(file) > Now.AddMinutes(-1))
+            Assert.Equal("南側から", PhotoRows().Rows.Cast(Of DataRow)().Single()("コメント"))
+            Assert.Empty(answer.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesFileAndRowAfterConfirmation()
+        Using answer As New MessageBoxAnswer(DialogResult.OK), main = StartMain()
+            Using viewer = OnViewer(Sub(v) v.deleteMenuItem.PerformClick())
+                DoubleClickTile(main)
+            End Using
+            Assert.Contains("画像ファイルを削除します", answer.Texts.Single())
+            Assert.False(File.Exists(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg")))
+            Assert.Equal(0, PhotoRows().Rows.Count)
+            Assert.True(WaitFor(Function() Tiles(main).Length = 0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CloseWithUnsavedChangesAsksFirst()
+        Using main = StartMain()
+            Dim asked As New List(Of String), stayedOpen As Boolean
+            Using viewer = OnViewer(Sub(v)
+                                        v.closeMenuItem.PerformClick()
+                                        Assert.False(v.Visible, "an unchanged image closes without asking")
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Using viewer = OnViewer(Sub(v)
+                                        EditComment(v, "南側から")
+                                        Using cancel As New MessageBoxAnswer(DialogResult.Cancel)
+                                            v.closeMenuItem.PerformClick()
+                                            asked.AddRange(cancel.Texts)
+                                        End Using
+                                        stayedOpen = v.Visible
+                                        Using no As New MessageBoxAnswer(DialogResult.No)
+                                            v.closeMenuItem.PerformClick()
+                                            asked.AddRange(no.Texts)
+                                        End Using
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.True(stayedOpen)
+            Assert.Equal(2, asked.Count)
+            Assert.Contains("画像が保存されていません", asked(0))
+            Assert.True(Application.OpenForms.OfType(Of frmImageShow)().Count = 0)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWritesACopyUnlessStockOnly()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            Dim copy As String = Path.Combine(SystemProperty.AppPath, "copy.jpg")
+            Using dialog = AnswerFileDialog(copy),
+                  viewer = OnViewer(Sub(v)
+                                        Assert.True(WaitFor(Function() v.saveAsMenuItem.Enabled))
+                                        v.saveAsMenuItem.PerformClick()
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Using img = Image.FromFile(copy)
+                Assert.Equal(400, img.Width)
+            End Using
+            Assert.Equal(1, PhotoRows().Rows.Count)
+
+            CommandLineControl.cmbInfo.IsStockOnlyAuthrority = True
+            Dim enabled As Boolean = True
+            Using viewer = OnViewer(Sub(v)
+                                        enabled = Not WaitFor(Function() Not v.saveAsMenuItem.Enabled)
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.False(enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveOptionsSetQualityPerKindWithSizesAndPreview()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            Dim before As String = Nothing, after As String = Nothing, preview As Integer
+            Using viewer = OnViewer(Sub(v)
+                                        v.saveOptionMenuItem.PerformClick()
+                                        Dim tool = ShownTool(Of ImageSaveOptionTool)(v)
+                                        Assert.True(tool.rbMode3.Checked)
+                                        tool.quantumRadioButton.PerformClick()
+                                        tool.quantumTrackBar.Value = 30
+                                        GetType(ImageSaveOptionTool).GetMethod("quantumTrackBar_MouseUp", Hidden).Invoke(tool,
+                                            New Object() {tool.quantumTrackBar, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                                        before = tool.saveBeforeLabel.Text
+                                        after = tool.saveAfterLabel.Text
+                                        preview = tool.testImageKit.ImageWidth
+                                        tool.rbMode2.PerformClick()
+                                        Assert.True(tool.filesizeRadioButton.Checked)
+                                        EditComment(v, "南側から")
+                                        Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
+                                        v.saveMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Dim file As String = Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg")
+            Assert.StartsWith(New FileInfo(file).Length.ToString("#,0"), after)
+            Assert.NotEqual(before, after)
+            Assert.Equal(400, preview)
+            Using ini As New IniProfile(DefineCommon._SystemDataFile)
+                ini.ApplicationName = "ImageProperty"
+                ini.KeyName = "SavePriority2"
+                Assert.Equal(0, ini.GetInteger(-1))
+                ini.KeyName = "JpegQuantum2"
+                Assert.Equal(30, ini.GetInteger(-1))
+                ini.KeyName = "SavePriority1"
+                Assert.Equal(1, ini.GetInteger(-1))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintMakesThePageAndPropertiesAskTheShell()
+        Using answer As New MessageBoxAnswer(DialogResult.OK), main = StartMain()
+            Dim propertyMessages As Integer = -1
+            Using viewer = OnViewer(Sub(v)
+                                        v.printMenuItem.PerformClick()
+                                        v.propertyMenuItem.PerformClick()
+                                        propertyMessages = answer.Texts.Count
+                                        File.Delete(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg"))
+                                        v.propertyMenuItem.PerformClick()
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Dim page As String = answer.Texts(1).Split({ControlChars.Lf, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries).Last()
+            Using img = Image.FromFile(page)
+                Assert.Equal(1240, img.Width)
+            End Using
+            Assert.Equal(2, propertyMessages)
+            Assert.Equal(3, answer.Texts.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZoomMenuItemsAndSplitButton()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            Dim labels As New List(Of String), scale As Single
+            Using viewer = OnViewer(Sub(v)
+                                        v.ratio200MenuItem.PerformClick()
+                                        labels.Add(v.zoomPropertyLabel.Text)
+                                        scale = v.mainImageKit.DispScaleX
+                                        For Each item In {v.zoomScaleMenuItem, v.zoomWidthMenuItem, v.zoomHeightMenuItem}
+                                            item.PerformClick()
+                                            labels.Add(v.zoomPropertyLabel.Text)
+                                        Next
+                                        v.zoomToolButton.PerformButtonClick()
+                                        labels.Add(v.zoomPropertyLabel.Text)
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.Equal({"実寸：200%", "ｲﾒｰｼﾞ全体", "ｲﾒｰｼﾞ幅", "ｲﾒｰｼﾞ高さ", "実寸：800%"}, labels)
+            Assert.Equal(2.0F, scale)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReadOnlyModeOpensTheViewerWithoutEditing()
+        Using answer As New MessageBoxAnswer(), main = StartMain(editMode:=2)
+            Dim available As New List(Of Boolean)
+            Using viewer = OnViewer(Sub(v)
+                                        available.AddRange({v.saveMenuItem.Available, v.deleteMenuItem.Available, v.imageMenuItem.Available, v.printMenuItem.Available})
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.Equal({False, False, False, True}, available)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreReadOnOpenAndWrittenOnClose()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            Dim settings As String = Path.Combine(SystemProperty.AppPath, "B_system", "1B_SysDat.ini")
+            File.WriteAllText(settings, "[ImageProperty]" & vbCrLf & "ShowGrid=1" & vbCrLf & "GridSpan=25" & vbCrLf)
+            Dim grid As Boolean, span As Decimal
+            Using viewer = OnViewer(Sub(v)
+                                        grid = v.gridMenuItem.Checked
+                                        span = v.spanToolUpDown.Value
+                                        v.rulerMenuItem.PerformClick()
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.True(grid)
+            Assert.Equal(25D, span)
+            Assert.Contains("ShowRuler=1", File.ReadAllText(settings))
+        End Using
+    End Sub
+
+End Class
