@@ -152,6 +152,8 @@ Partial Public Class frmImageShow
         _zoomCount = 8
         _openExt = "jpg;jpeg;bmp;png;pcx;fpx;tif;tiff;gif"
         _saveExt = "jpg"
+        ' Exif の GPS 情報は既定で読む(ImageMaker と同じ。Shift+Ctrl+C で表示)
+        AllowExif = True
         ' グリッド間隔(ツールバーのラベルの後ろに置く)
         spanToolUpDown = New ToolStripNumericUpDown With {.Name = "spanToolUpDown", .Minimum = 1, .Maximum = 4096}
         ToolStrip1.Items.Add(spanToolUpDown)

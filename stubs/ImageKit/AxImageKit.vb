@@ -632,7 +632,8 @@ Namespace AxIMAGEKIT7Lib
 
         Protected Overrides Sub OnKeyUp(e As KeyEventArgs)
             MyBase.OnKeyUp(e)
-            RaiseEvent KeyUpEvent(Me, New _IImageKitEvents_KeyUpEvent(CShort(e.KeyValue)))
+            ' The key's code alone: Mono's KeyValue also carries the modifier bits.
+            RaiseEvent KeyUpEvent(Me, New _IImageKitEvents_KeyUpEvent(CShort(e.KeyCode)))
         End Sub
 
         Protected Overrides Sub OnDragEnter(e As DragEventArgs)

@@ -177,7 +177,15 @@ Namespace IMAGEKIT7Lib
                 Dim img As Image = ReadFile(False)
                 If img Is Nothing Then Return False
                 Using img
-                    _exif.Read(img)
+                    ' libgdiplus reads a JPEG's Exif tags only from a file it opens itself (by a path with
+                    ' the system's separators), not from a stream.
+                    Try
+                        Using tags As Image = Image.FromFile(FileName.Replace("\"c, Path.DirectorySeparatorChar))
+                            _exif.Read(tags)
+                        End Using
+                    Catch ex As Exception
+                        _exif.Read(img)
+                    End Try
                     _kit.ReplaceImage(0, ImageKit.CopyBitmap(img))
                 End Using
                 _kit.LastError = ImageKit.ErrNone

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 Imports ImageMaster
 
 ''' <summary>
@@ -41,6 +42,56 @@ Public Class ViewerTests
             Return rows
         End Using
     End Function
+
+    ''' <summary>Adds an Exif block with GPS data (35°40'12.34"N 139°45'30"E, WGS-84) to a JPEG, as a camera writes it.</summary>
+    Private Shared Sub AddGps(path As String)
+        Dim tiff As New List(Of Byte)
+        Dim u16 = Sub(v As Integer) tiff.AddRange(BitConverter.GetBytes(CUShort(v)))
+        Dim u32 = Sub(v As Long) tiff.AddRange(BitConverter.GetBytes(CUInt(v)))
+        Dim entry = Sub(tag As Integer, type As Integer, count As Integer, value As Long)
+                        u16(tag) : u16(type) : u32(count) : u32(value)
+                    End Sub
+        tiff.AddRange({&H49, &H49, &H2A, 0}) : u32(8)
+        u16(1) : entry(&H8825, 4, 1, 26) : u32(0)      ' IFD0: where the GPS IFD is
+        Dim data As Integer = 26 + 2 + 6 * 12 + 4
+        u16(6)
+        entry(&H0, 1, 4, &H202)                         ' GPSVersionID 2.2.0.0
+        entry(&H1, 2, 2, AscW("N"c))
+        entry(&H2, 5, 3, data)
+        entry(&H3, 2, 2, AscW("E"c))
+        entry(&H4, 5, 3, data + 24)
+        entry(&H12, 2, 7, data + 48)
+        u32(0)
+        For Each v In {35, 1, 40, 1, 1234, 100, 139, 1, 45, 1, 30, 1}
+            u32(v)
+        Next
+        tiff.AddRange(Text.Encoding.ASCII.GetBytes("WGS-84" & ChrW(0)))
+        Dim app1 = Text.Encoding.ASCII.GetBytes("Exif" & ChrW(0) & ChrW(0)).Concat(tiff).ToArray()
+        Dim jpeg = File.ReadAllBytes(path)
+        File.WriteAllBytes(path, New Byte() {&HFF, &HD8, &HFF, &HE1, CByte((app1.Length + 2) >> 8), CByte((app1.Length + 2) And &HFF)}.Concat(app1).Concat(jpeg.Skip(2)).ToArray())
+    End Sub
+
+    <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(name As IntPtr) As IntPtr
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XKeysymToKeycode(display As IntPtr, keysym As IntPtr) As Byte
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XFlush(display As IntPtr) As Integer
+    End Function
+    <DllImport("libXtst.so.6")> Private Shared Function XTestFakeKeyEvent(display As IntPtr, keycode As UInteger, press As Boolean, delay As IntPtr) As Boolean
+    End Function
+
+    ''' <summary>Types a key chord on the X keyboard (keysyms, pressed in order, released in reverse).</summary>
+    Private Shared Sub PressKeys(ParamArray keysyms As Integer())
+        Dim display = XOpenDisplay(IntPtr.Zero)
+        Dim codes = keysyms.Select(Function(k) CUInt(XKeysymToKeycode(display, New IntPtr(k)))).ToArray()
+        For Each c In codes
+            XTestFakeKeyEvent(display, c, True, IntPtr.Zero)
+        Next
+        For Each c In codes.Reverse()
+            XTestFakeKeyEvent(display, c, False, IntPtr.Zero)
+        Next
+        XFlush(display)
+    End Sub
 
     ''' <summary>A program folder as installed (with B_Temp), the command line the program was started with, and MainMaster shown with its grid.</summary>
     Private Shared Function StartMain(Optional editMode As Integer = 0) As MainMaster
@@ -347,6 +398,24 @@ Public Class ViewerTests
             Assert.True(grid)
             Assert.Equal(25D, span)
             Assert.Contains("ShowRuler=1", File.ReadAllText(settings))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShiftCtrlCShowsTheGpsInformation()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            AddGps(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg"))
+            Using viewer = OnViewer(Sub(v)
+                                        v.Activate()
+                                        v.mainImageKit.Focus()
+                                        PressKeys(&HFFE1, &HFFE3, AscW("c"c))   ' Shift_L, Control_L, c
+                                        WaitFor(Function() answer.Texts.Count > 0)
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.Contains("Latitude：N 35/1 40/1 1234/100", answer.Texts.Single())
+            Assert.Contains("MapDatum：WGS-84", answer.Texts.Single())
         End Using
     End Sub
 
