@@ -386,7 +386,9 @@ Partial Public Class frmImageShow
 			Dim mnuItem As ToolStripDropDownItem = DirectCast(sender, ToolStripDropDownItem)
 			' Rebuilt on every hover. The same item instances are re-added, so their handlers and
 			' check states are kept.
-			mnuItem.DropDownItems.Clear()
+			' Mono は項目を加えた先の一覧へ移さない(元の一覧に残る)ので、メニューとボタンの両方を空にしてから加える
+			imageMenuItem.DropDownItems.Clear()
+			imageToolButton.DropDownItems.Clear()
 			mnuItem.DropDownItems.AddRange(New ToolStripItem() {editToolMenuItem, _
                                           imageSeparator1, _
                                           resizeMenuItem, _
@@ -582,7 +584,9 @@ Partial Public Class frmImageShow
 		Try
 			'項目の展開タイミングで内容を追加
 			Dim mnuItem As ToolStripDropDownItem = DirectCast(sender, ToolStripDropDownItem)
-			mnuItem.DropDownItems.Clear()
+			' Mono は項目を加えた先の一覧へ移さない(元の一覧に残る)ので、メニューとボタンの両方を空にしてから加える
+			zoomMenuItem.DropDownItems.Clear()
+			zoomToolButton.DropDownItems.Clear()
 			mnuItem.DropDownItems.AddRange(New ToolStripItem() {zoomScaleMenuItem, _
                                           zoomWidthMenuItem, _
                                           zoomHeightMenuItem, _

@@ -481,7 +481,16 @@ Namespace AxIMAGEKIT7Lib
             g.SetClip(New Rectangle(Point.Empty, _room))
             g.InterpolationMode = If(_view.Width < bmp.Width, InterpolationMode.HighQualityBilinear, InterpolationMode.NearestNeighbor)
             g.PixelOffsetMode = PixelOffsetMode.Half
-            g.DrawImage(bmp, _view, 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel)
+            If _view.Size = bmp.Size Then
+                ' Unscaled, libgdiplus draws nothing where the picture reaches the window's right or
+                ' bottom edge (a larger picture, or a preview); a brush of the image paints it.
+                Using brush As New TextureBrush(bmp)
+                    brush.TranslateTransform(_view.X, _view.Y)
+                    g.FillRectangle(brush, Rectangle.Intersect(_view, New Rectangle(Point.Empty, _room)))
+                End Using
+            Else
+                g.DrawImage(bmp, _view, 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel)
+            End If
             g.PixelOffsetMode = PixelOffsetMode.Default
             Dim sx As Single = CSng(_view.Width / bmp.Width), sy As Single = CSng(_view.Height / bmp.Height)
 

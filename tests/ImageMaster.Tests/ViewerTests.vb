@@ -347,7 +347,7 @@ Public Class ViewerTests
     <Fact>
     Public Sub ZoomMenuItemsAndSplitButton()
         Using answer As New MessageBoxAnswer(), main = StartMain()
-            Dim labels As New List(Of String), scale As Single
+            Dim labels As New List(Of String), scale As Single, listed As Boolean
             Using viewer = OnViewer(Sub(v)
                                         v.ratio200MenuItem.PerformClick()
                                         labels.Add(v.zoomPropertyLabel.Text)
@@ -358,11 +358,17 @@ Public Class ViewerTests
                                         Next
                                         v.zoomToolButton.PerformButtonClick()
                                         labels.Add(v.zoomPropertyLabel.Text)
+                                        GetType(frmImageShow).GetMethod("zoomMenuItem_MouseEnter", Hidden).Invoke(v, {v.zoomToolButton, EventArgs.Empty})
+                                        v.zoomToolButton.ShowDropDown()
+                                        listed = v.ratio400MenuItem.Visible
+                                        v.ratio400MenuItem.PerformClick()
+                                        labels.Add(v.zoomPropertyLabel.Text)
                                         v.closeMenuItem.PerformClick()
                                     End Sub)
                 DoubleClickTile(main)
             End Using
-            Assert.Equal({"実寸：200%", "ｲﾒｰｼﾞ全体", "ｲﾒｰｼﾞ幅", "ｲﾒｰｼﾞ高さ", "実寸：800%"}, labels)
+            Assert.Equal({"実寸：200%", "ｲﾒｰｼﾞ全体", "ｲﾒｰｼﾞ幅", "ｲﾒｰｼﾞ高さ", "実寸：800%", "実寸：400%"}, labels)
+            Assert.True(listed, "the split button's drop-down lists the zoom items")
             Assert.Equal(2.0F, scale)
         End Using
     End Sub
