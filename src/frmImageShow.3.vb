@@ -438,6 +438,35 @@ Partial Public Class frmImageShow
 		_processStatus = ImageDefine.ProcessStatusType.Editable
 	End Sub
 
+	Private Sub resizeMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles resizeMenuItem.Click
+		Logger.LogWrite(Name & ".resizeMenuItem_Click", Logger.MessageType.Debug)
+
+		'======================
+		'編集可否判定
+		If Not CanProcessing() Then Return
+
+		Select Case _processStatus
+			Case ImageDefine.ProcessStatusType.Resize
+				Return
+
+			Case ImageDefine.ProcessStatusType.Editable
+				'編集中の場合は編集を終了しておく
+				EndEdit()
+
+			Case ImageDefine.ProcessStatusType.Trim, _
+			 ImageDefine.ProcessStatusType.Secret
+				'領域指定中の場合は領域指定を非表示にしておく
+				SetRectDrawEnable(FALSE, FALSE)
+		End Select
+
+		'======================
+		'処理開始
+		ImageToolVisible(TRUE, _resizeTool)
+		_processStatus = ImageDefine.ProcessStatusType.Resize
+
+		_resizeTool.Apply()
+	End Sub
+
 	Private Sub trimMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles trimMenuItem.Click
 		Logger.LogWrite(Name & ".trimMenuItem_Click", Logger.MessageType.Debug)
 
@@ -470,6 +499,35 @@ Partial Public Class frmImageShow
 
 		' Apply runs last, after the region, mode button and status are set.
 		_trimTool.Apply()
+	End Sub
+
+	Private Sub rotateMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rotateMenuItem.Click
+		Logger.LogWrite(Name & ".rotateMenuItem_Click", Logger.MessageType.Debug)
+
+		'======================
+		'編集可否判定
+		If Not CanProcessing() Then Return
+
+		Select Case _processStatus
+			Case ImageDefine.ProcessStatusType.Rotate
+				Return
+
+			Case ImageDefine.ProcessStatusType.Editable
+				'編集中の場合は編集を終了しておく
+				EndEdit()
+
+			Case ImageDefine.ProcessStatusType.Trim, _
+			 ImageDefine.ProcessStatusType.Secret
+				'領域指定中の場合は領域指定を非表示にしておく
+				SetRectDrawEnable(FALSE, FALSE)
+		End Select
+
+		'======================
+		'処理開始
+		ImageToolVisible(TRUE, _rotateTool)
+		_processStatus = ImageDefine.ProcessStatusType.Rotate
+
+		_rotateTool.Apply()
 	End Sub
 
 	Private Sub secretMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles secretMenuItem.Click

@@ -9,10 +9,10 @@ Imports ImageMaster
 ''' </summary>
 Public Class ViewerTests
 
-    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+    Friend Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     ''' <summary>A JPEG of the given size written to path.</summary>
-    Private Shared Sub MakeJpeg(path As String, width As Integer, height As Integer)
+    Friend Shared Sub MakeJpeg(path As String, width As Integer, height As Integer)
         Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
         Using bmp As New Bitmap(width, height)
             Using g As Graphics = Graphics.FromImage(bmp)
@@ -24,7 +24,7 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>写真 order 1 of property 1001 (folder 4, not published): its file and its 画像マスタ row.</summary>
-    Private Shared Function SeedPhoto(folder As String) As String
+    Friend Shared Function SeedPhoto(folder As String) As String
         Dim file As String = Path.Combine(folder, "B_Jpeg", "4", "k1001p4.jpg")
         MakeJpeg(file, 400, 300)
         Using db As New DBImage(Nothing, Nothing)
@@ -35,7 +35,7 @@ Public Class ViewerTests
         Return file
     End Function
 
-    Private Shared Function PhotoRows() As DataTable
+    Friend Shared Function PhotoRows() As DataTable
         Using db As New DBImage(Nothing, Nothing)
             Dim rows = db.GetImageMst(2)
             db.DBClose()
@@ -44,7 +44,7 @@ Public Class ViewerTests
     End Function
 
     ''' <summary>Adds an Exif block with GPS data (35°40'12.34"N 139°45'30"E, WGS-84) to a JPEG, as a camera writes it.</summary>
-    Private Shared Sub AddGps(path As String)
+    Friend Shared Sub AddGps(path As String)
         Dim tiff As New List(Of Byte)
         Dim u16 = Sub(v As Integer) tiff.AddRange(BitConverter.GetBytes(CUShort(v)))
         Dim u32 = Sub(v As Long) tiff.AddRange(BitConverter.GetBytes(CUInt(v)))
@@ -81,7 +81,7 @@ Public Class ViewerTests
     End Function
 
     ''' <summary>Types a key chord on the X keyboard (keysyms, pressed in order, released in reverse).</summary>
-    Private Shared Sub PressKeys(ParamArray keysyms As Integer())
+    Friend Shared Sub PressKeys(ParamArray keysyms As Integer())
         Dim display = XOpenDisplay(IntPtr.Zero)
         Dim codes = keysyms.Select(Function(k) CUInt(XKeysymToKeycode(display, New IntPtr(k)))).ToArray()
         For Each c In codes
@@ -94,7 +94,7 @@ Public Class ViewerTests
     End Sub
 
     ''' <summary>A program folder as installed (with B_Temp), the command line the program was started with, and MainMaster shown with its grid.</summary>
-    Private Shared Function StartMain(Optional editMode As Integer = 0) As MainMaster
+    Friend Shared Function StartMain(Optional editMode As Integer = 0) As MainMaster
         Dim folder As String = NewProgramFolder()
         Directory.CreateDirectory(Path.Combine(folder, "B_Temp"))
         DefineCommon._DreamUserNumber = "1"
@@ -107,19 +107,19 @@ Public Class ViewerTests
         Return main
     End Function
 
-    Private Shared Function Tiles(main As MainMaster) As ucImageBox()
+    Friend Shared Function Tiles(main As MainMaster) As ucImageBox()
         Dim boxes = TryCast(GetType(MainMaster).GetField("m_DynamicUC", Hidden).GetValue(main), ucImageBox())
         Return If(boxes, New ucImageBox() {}).Where(Function(b) b IsNot Nothing AndAlso b.ImageMemo <> "").ToArray()
     End Function
 
     ''' <summary>Double-clicks the first tile as the user does; returns when the viewer it opens has closed.</summary>
-    Private Shared Sub DoubleClickTile(main As MainMaster)
+    Friend Shared Sub DoubleClickTile(main As MainMaster)
         GetType(MainMaster).GetMethod("ControlImageBoxDblClickEvent", Hidden).Invoke(main,
             New Object() {Tiles(main)(0), New MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0)})
     End Sub
 
     ''' <summary>Runs action once on the viewer when it is shown with its image; then, unless the action closed it, closes it.</summary>
-    Private Shared Function OnViewer(action As Action(Of frmImageShow)) As Timer
+    Friend Shared Function OnViewer(action As Action(Of frmImageShow)) As Timer
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick,
             Sub()
@@ -136,7 +136,7 @@ Public Class ViewerTests
     ''' Answers the next file dialog (the stand-in's open or save dialog) as a user does: types the
     ''' path into its file-name box and presses Open/Save.
     ''' </summary>
-    Private Shared Function AnswerFileDialog(fileName As String) As Timer
+    Friend Shared Function AnswerFileDialog(fileName As String) As Timer
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick,
             Sub()
@@ -151,14 +151,14 @@ Public Class ViewerTests
     End Function
 
     ''' <summary>Edits the image's comment in the viewer's 画像コメント panel, as the user types it; returns the comment shown before.</summary>
-    Private Shared Function EditComment(viewer As frmImageShow, comment As String) As String
+    Friend Shared Function EditComment(viewer As frmImageShow, comment As String) As String
         viewer.commentMenuItem.PerformClick()
         Dim box = ShownTool(Of ImageCommentTool)(viewer).txtImageComment
         EditComment = box.Text
         box.Text = comment
     End Function
 
-    Private Shared Function ShownTool(Of T As Control)(viewer As frmImageShow) As T
+    Friend Shared Function ShownTool(Of T As Control)(viewer As frmImageShow) As T
         Return viewer.toolPanel.Controls.OfType(Of T)().Single()
     End Function
 

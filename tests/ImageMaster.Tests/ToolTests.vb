@@ -1,0 +1,165 @@
+Imports System.IO
+Imports ImageMaster
+Imports ImageMaster.Tests.ViewerTests
+
+''' <summary>
+''' The viewer's editing tools (画像 menu panels, undo/redo, 表示), on 写真1 (400 × 300) opened from
+''' its tile as the user opens it.
+''' </summary>
+Public Class ToolTests
+
+    ''' <summary>Opens 写真1 in the viewer and runs action on it; the action ends by closing it.</summary>
+    Private Shared Sub InViewer(action As Action(Of frmImageShow), Optional answer As DialogResult = DialogResult.OK)
+        Using answers As New MessageBoxAnswer(answer), main = StartMain(), viewer = OnViewer(action)
+            DoubleClickTile(main)
+        End Using
+    End Sub
+
+    Private Shared Function ImageSize(viewer As frmImageShow) As Size
+        Return New Size(viewer.mainImageKit.ImageWidth, viewer.mainImageKit.ImageHeight)
+    End Function
+
+    <Fact>
+    Public Sub UndoRedoFromMenuAndToolButtonsAndRevert()
+        Dim sizes As New List(Of Size), changedAfterRevert As Boolean = True
+        InViewer(Sub(v)
+                     v.rotateMenuItem.PerformClick()
+                     Dim tool = ShownTool(Of ImageRotateTool)(v)
+                     tool.rotateFlipButton1.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     Assert.True(WaitFor(Function() v.undoMenuItem.Enabled))
+                     v.undoMenuItem.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     Assert.True(WaitFor(Function() v.redoMenuItem.Enabled))
+                     v.redoMenuItem.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     Assert.True(WaitFor(Function() tool.undoToolButton.Enabled))
+                     tool.undoToolButton.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     Assert.True(WaitFor(Function() tool.redoToolButton.Enabled))
+                     tool.redoToolButton.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     tool.rotateFlipButton3.PerformClick()
+                     Assert.True(WaitFor(Function() v.refreshMenuItem.Enabled))
+                     v.refreshMenuItem.PerformClick()
+                     changedAfterRevert = v.IsChanged()
+                     v.closeMenuItem.PerformClick()
+                 End Sub, DialogResult.Yes)
+        Assert.Equal({New Size(300, 400), New Size(400, 300), New Size(300, 400), New Size(400, 300), New Size(300, 400)}, sizes)
+        Assert.False(changedAfterRevert)
+    End Sub
+
+    <Fact>
+    Public Sub ResizeToTheGivenSizeKeepingTheAspectOrNot()
+        Dim labels As New List(Of String), sizes As New List(Of Size)
+        InViewer(Sub(v)
+                     v.resizeMenuItem.PerformClick()
+                     Dim tool = ShownTool(Of ImageResizeTool)(v)
+                     tool.specRadioButton.Checked = True
+                     tool.specWidthUpDown.Value = 200
+                     tool.specHeightUpDown.Value = 200
+                     tool.aspectRadioButton.Checked = True
+                     labels.Add(tool.destinateLabel.Text)
+                     tool.executeButton.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     tool.variantRadioButton.Checked = True
+                     labels.Add(tool.destinateLabel.Text)
+                     tool.executeButton.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     v.saveMenuItem.PerformClick()
+                 End Sub)
+        Assert.Equal({"200 × 150", "200 × 200"}, labels)
+        Assert.Equal({New Size(200, 150), New Size(200, 200)}, sizes)
+        Using img = Image.FromFile(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg"))
+            Assert.Equal(New Size(200, 200), img.Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrimToTheMarginBoxes()
+        Dim size As Size
+        InViewer(Sub(v)
+                     v.trimMenuItem.PerformClick()
+                     Dim tool = ShownTool(Of ImageTrimTool)(v)
+                     tool.leftUpDown.Value = 50
+                     tool.rightUpDown.Value = 100
+                     tool.topUpDown.Value = 20
+                     tool.bottomUpDown.Value = 80
+                     tool.executeButton.PerformClick()
+                     size = ImageSize(v)
+                     v.saveMenuItem.PerformClick()
+                 End Sub)
+        Assert.Equal(New Size(250, 200), size)
+    End Sub
+
+    <Fact>
+    Public Sub RotateAndFlipAndTurnByAnAngleWithTheFillColour()
+        Dim sizes As New List(Of Size)
+        InViewer(Sub(v)
+                     v.rotateMenuItem.PerformClick()
+                     Dim tool = ShownTool(Of ImageRotateTool)(v)
+                     For Each button In {tool.rotateFlipButton2, tool.rotateFlipButton3, tool.rotateFlipButton4}
+                         button.PerformClick()
+                         sizes.Add(ImageSize(v))
+                     Next
+                     tool.cutRegionCheckBox.Checked = False
+                     tool.sourceCheckBox.Checked = False
+                     tool.backgroundPictureBox.BackColor = Color.Red
+                     tool.angleUpDown.Value = 45
+                     tool.executeButton.PerformClick()
+                     sizes.Add(ImageSize(v))
+                     v.saveMenuItem.PerformClick()
+                 End Sub)
+        Assert.Equal(New Size(300, 400), sizes(0))
+        Assert.Equal(New Size(300, 400), sizes(2))
+        Assert.True(sizes(3).Width > 450, sizes(3).ToString())
+        Using img As New Bitmap(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg"))
+            Dim corner = img.GetPixel(2, 2)
+            Assert.True(corner.R > 200 AndAlso corner.G < 60 AndAlso corner.B < 60, corner.ToString())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WatermarkDrawsTheTextInTheChosenRegion()
+        Dim region As Rectangle, file As String = Nothing, original As Bitmap = Nothing
+        InViewer(Sub(v)
+                     file = Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg")
+                     original = New Bitmap(file)
+                     v.secretMenuItem.PerformClick()
+                     Dim tool = ShownTool(Of ImageSecretTool)(v)
+                     tool.stringTextBox.Text = "SAMPLE"
+                     tool.opacityUpDown.Value = 100
+                     tool.executeButton.PerformClick()
+                     region = Rectangle.FromLTRB(v.mainImageKit.RectLeft, v.mainImageKit.RectTop, v.mainImageKit.RectRight, v.mainImageKit.RectBottom)
+                     v.saveMenuItem.PerformClick()
+                 End Sub)
+        Dim changedInside As Integer, changedOutside As Integer
+        Using before As Bitmap = original, saved As New Bitmap(file)
+            For y As Integer = 0 To 299 Step 2
+                For x As Integer = 0 To 399 Step 2
+                    Dim a = before.GetPixel(x, y), b = saved.GetPixel(x, y)
+                    If Math.Abs(CInt(a.R) - b.R) + Math.Abs(CInt(a.G) - b.G) + Math.Abs(CInt(a.B) - b.B) > 90 Then
+                        If region.Contains(x, y) Then changedInside += 1 Else changedOutside += 1
+                    End If
+                Next
+            Next
+        End Using
+        Assert.True(changedInside > 20, changedInside & " changed in " & region.ToString())
+        Assert.Equal(0, changedOutside)
+    End Sub
+
+    <Fact>
+    Public Sub ToolPanelCloseButtonHidesIt()
+        Dim shown As Boolean, collapsed As Boolean
+        InViewer(Sub(v)
+                     v.trimMenuItem.PerformClick()
+                     shown = Not v.SplitContainer1.Panel2Collapsed
+                     v.toolCloseToolButton.PerformClick()
+                     collapsed = v.SplitContainer1.Panel2Collapsed AndAlso v.toolPanel.Controls.Count = 0
+                     v.closeMenuItem.PerformClick()
+                 End Sub)
+        Assert.True(shown)
+        Assert.True(collapsed)
+    End Sub
+
+End Class
