@@ -148,6 +148,76 @@ Public Class ToolTests
         Assert.Equal(0, changedOutside)
     End Sub
 
+    ''' <summary>The screen point over image pixel p, for an image shown unscaled in the viewer.</summary>
+    Private Shared Function OnScreen(viewer As frmImageShow, p As Point) As Point
+        Dim kit = viewer.mainImageKit
+        Dim origin As New Point(Math.Max(0, (kit.ClientSize.Width - kit.ImageWidth) \ 2), Math.Max(0, (kit.ClientSize.Height - kit.ImageHeight) \ 2))
+        Return kit.PointToScreen(New Point(origin.X + p.X, origin.Y + p.Y))
+    End Function
+
+    <Fact>
+    Public Sub FreeDrawingAndStampsAreKeptWhenEditingEnds()
+        Dim stamp As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bmp")
+        Using bmp As New Bitmap(40, 40)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.Black)
+                g.FillRectangle(Brushes.Lime, 5, 5, 30, 30)
+            End Using
+            bmp.Save(stamp, Imaging.ImageFormat.Bmp)
+        End Using
+        Dim stampPanel As Boolean
+        InViewer(Sub(v)
+                     v.Activate()
+                     v.editToolMenuItem.PerformClick()
+                     Dim bar = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "編集" AndAlso f.Visible)
+                     Dim functions = bar.Controls.OfType(Of ToolStrip)().Single().Items.Cast(Of ToolStripItem)()
+                     functions.Single(Function(b) b.Text = "フリー描画").PerformClick()
+                     DragMouse(OnScreen(v, New Point(40, 250)), OnScreen(v, New Point(200, 250)), OnScreen(v, New Point(360, 250)))
+                     functions.Single(Function(b) b.Text = "スタンプ").PerformClick()
+                     stampPanel = WaitFor(Function() v.toolPanel.Controls.OfType(Of ImageStampTool)().Any())
+                     Using dialog = AnswerFileDialog(stamp)
+                         ShownTool(Of ImageStampTool)(v).openToolButton.PerformClick()
+                     End Using
+                     DragMouse(OnScreen(v, New Point(300, 60)))
+                     Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
+                     v.saveMenuItem.PerformClick()
+                 End Sub)
+        Assert.True(stampPanel)
+        Using saved As New Bitmap(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg"))
+            Dim line = saved.GetPixel(300, 250), inStamp = saved.GetPixel(300, 60), besideStamp = saved.GetPixel(283, 43)
+            Assert.True(line.R < 60 AndAlso line.G < 60 AndAlso line.B < 60, "line " & line.ToString())
+            Assert.True(inStamp.G > 200 AndAlso inStamp.R < 60, "stamp " & inStamp.ToString())
+            Assert.True(besideStamp.B > 140, "transparent part " & besideStamp.ToString())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CommentIsFilledFromTheRegisteredListAndSavedWithTheShortComment()
+        Dim listed As New List(Of String)
+        Using answers As New MessageBoxAnswer(), main = StartMain()
+            Dim rank As New MstRank()
+            rank.AddRankMst(New MstRankInfo With {.ChangeFlagNumber = 1, .RankName = "南向きの明るい居間"})
+            rank.AddRankMst(New MstRankInfo With {.ChangeFlagNumber = 2, .RankName = "駅近"})
+            Using viewer = OnViewer(Sub(v)
+                                        v.commentMenuItem.PerformClick()
+                                        Dim tool = ShownTool(Of ImageCommentTool)(v)
+                                        listed.AddRange(tool.cmbComment.Items.Cast(Of String)().Concat(tool.cmbEazyComment.Items.Cast(Of String)()))
+                                        tool.cmbComment.SelectedItem = "南向きの明るい居間"
+                                        tool.btnRefresh.PerformClick()
+                                        tool.txtImageSimpleComment.Text = "駅近"
+                                        Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
+                                        v.saveMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.Contains("選択されたコメントをテキストに反映します", answers.Texts.Single())
+        End Using
+        Assert.Equal({"", "南向きの明るい居間", "", "駅近"}, listed)
+        Dim row = PhotoRows().Rows.Cast(Of DataRow)().Single()
+        Assert.Equal("南向きの明るい居間", row("コメント"))
+        Assert.Equal("駅近", row("簡易コメント"))
+    End Sub
+
     <Fact>
     Public Sub ToolPanelCloseButtonHidesIt()
         Dim shown As Boolean, collapsed As Boolean

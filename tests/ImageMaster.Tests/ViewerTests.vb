@@ -80,6 +80,34 @@ Public Class ViewerTests
     <DllImport("libXtst.so.6")> Private Shared Function XTestFakeKeyEvent(display As IntPtr, keycode As UInteger, press As Boolean, delay As IntPtr) As Boolean
     End Function
 
+    <DllImport("libXtst.so.6")> Private Shared Function XTestFakeMotionEvent(display As IntPtr, screen As Integer, x As Integer, y As Integer, delay As IntPtr) As Boolean
+    End Function
+    <DllImport("libXtst.so.6")> Private Shared Function XTestFakeButtonEvent(display As IntPtr, button As UInteger, press As Boolean, delay As IntPtr) As Boolean
+    End Function
+
+    ''' <summary>Lets the forms run for the given time.</summary>
+    Friend Shared Sub Pump(milliseconds As Integer)
+        Dim limit As Date = Now.AddMilliseconds(milliseconds)
+        Do While Now < limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>Moves the X pointer through the screen points with the left button held (one point: a click).</summary>
+    Friend Shared Sub DragMouse(ParamArray points As Point())
+        Dim display = XOpenDisplay(IntPtr.Zero)
+        For i As Integer = 0 To points.Length - 1
+            XTestFakeMotionEvent(display, -1, points(i).X, points(i).Y, IntPtr.Zero)
+            If i = 0 Then XTestFakeButtonEvent(display, 1, True, IntPtr.Zero)
+            XFlush(display)
+            Pump(60)
+        Next
+        XTestFakeButtonEvent(display, 1, False, IntPtr.Zero)
+        XFlush(display)
+        Pump(200)
+    End Sub
+
     ''' <summary>Types a key chord on the X keyboard (keysyms, pressed in order, released in reverse).</summary>
     Friend Shared Sub PressKeys(ParamArray keysyms As Integer())
         Dim display = XOpenDisplay(IntPtr.Zero)
