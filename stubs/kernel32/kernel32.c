@@ -3,7 +3,12 @@
  * to KERNEL32.DLL with a dllmap in app.config. Mono passes the strings as UTF-8.
  * Ini files: section and key names match without regard to case; a missing file, section or key
  * gives the default; a write creates the file, section and key; a NULL key deletes the section and
- * a NULL value deletes the key. The program writes paths with backslashes: they are read as '/'. */
+ * a NULL value deletes the key. The program writes paths with backslashes: they are read as '/'.
+ * Also the SHELL32.DLL function ShellExecuteEx (frmImageShow's プロパティ), mapped to this library
+ * with a dllmap for Shell32: the property sheet it asks for is a part of the Windows shell, so the
+ * stand-in says on stderr which verb was asked for which file. */
+#include <errno.h>
+#include <unistd.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -161,5 +166,31 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
     fclose(f);
     ini_free(&t);
     free(added);
+    return 1;
+}
+
+/* SHELLEXECUTEINFO as the program declares it (frmImageShow.6.vb), laid out as C lays it out:
+ * 112 bytes with 64-bit pointers. Mono passes its strings as UTF-8. */
+typedef struct {
+    unsigned int cbSize, fMask;
+    void *hwnd;
+    const char *lpVerb, *lpFile, *lpParameters, *lpDirectory;
+    int nShow;
+    void *hInstApp, *lpIDList;
+    const char *lpClass;
+    void *hkeyClass;
+    unsigned int dwHotKey;
+    void *hIcon, *hProcess;
+} ShellExecuteInfo;
+
+/* As the shell does, fails (last error ERROR_INVALID_PARAMETER) on a structure of another size
+ * and (ERROR_FILE_NOT_FOUND) on a file that is not there; otherwise reports and succeeds. */
+int ShellExecuteEx(ShellExecuteInfo *info)
+{
+    if (!info || info->cbSize != sizeof *info) { errno = 87; return 0; }
+    if (!info->lpFile || !*info->lpFile || access(unix_path(info->lpFile), F_OK) != 0) { errno = 2; return 0; }
+    fprintf(stderr, "ShellExecuteEx: %s %s\n", info->lpVerb ? info->lpVerb : "open", info->lpFile);
+    fflush(stderr);
+    info->hInstApp = (void *)42; /* above 32: success */
     return 1;
 }
