@@ -34,4 +34,32 @@ Public Class RoomDrawTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FloorPlanEditInTheViewerHandsThePlanToRoomDraw()
+        Dim folder As String = NewProgramFolder()
+        RegisterRoomDraw()
+        Using answer As New MessageBoxAnswer(), form As New MainMaster()
+            form.Show()
+            Assert.True(WaitFor(Function() form.Text.Contains("1001")))
+            form.rdbMode1.PerformClick()
+            form.RoomDrawToolStripMenuItem.PerformClick()
+            Assert.True(WaitFor(Function() ViewerTests.Tiles(form).Length = 1))
+
+            Dim jpeg As String = Path.Combine(folder, "B_Jpeg", "1", "k1001p1.jpg")
+            File.SetLastWriteTime(jpeg, Now.AddDays(-1))
+            Dim button As Boolean
+            Using viewer = ViewerTests.OnViewer(Sub(v)
+                                                    button = v.RoomDrawToolStripButton.Available
+                                                    v.RoomDrawToolStripButton.PerformClick()
+                                                End Sub)
+                ViewerTests.DoubleClickTile(form)
+            End Using
+            Assert.True(button)
+            Assert.True(File.GetLastWriteTime(jpeg) > Now.AddMinutes(-1))
+            Assert.False(File.Exists(Path.Combine(folder, "B_Jpeg", "1", "k1001p1.BMP")))
+            Assert.True(form.Visible)
+            Assert.Empty(answer.Texts)
+        End Using
+    End Sub
+
 End Class
