@@ -219,6 +219,78 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub SlotDefaultsAreWrittenAndANewImageIsResizedWatermarkedAndCommentedByThem()
+        Using answers As New MessageBoxAnswer(), main = StartMain()
+            Using viewer = OnViewer(Sub(v)
+                                        v.commentSettingMenuItem.PerformClick()
+                                        ShownTool(Of ImageCommentSettingTool)(v).DataGridView1.Rows(5).Cells("コメント").Value = "駅近"
+                                        v.resizeSettingMenuItem.PerformClick()
+                                        ShownTool(Of ImageResizeSettingTool)(v).chkGazo2.Checked = True
+                                        v.secretSettingMenuItem.PerformClick()
+                                        ShownTool(Of ImageSecretSettingTool)(v).chkGazo2.Checked = True
+                                        v.resizeMenuItem.PerformClick()
+                                        Dim resize = ShownTool(Of ImageResizeTool)(v)
+                                        resize.specRadioButton.Checked = True
+                                        resize.specWidthUpDown.Value = 200
+                                        resize.specHeightUpDown.Value = 200
+                                        resize.aspectRadioButton.Checked = True
+                                        v.secretMenuItem.PerformClick()
+                                        ShownTool(Of ImageSecretTool)(v).stringTextBox.Text = "SAMPLE"
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Dim settings As String = File.ReadAllText(DefineCommon._SystemDataFile.Replace("\"c, "/"c))
+            Assert.Contains("ResSet5=1", settings)
+            Assert.Contains("Set5=1", settings)
+            Assert.Contains("_5=駅近", settings)
+
+            Dim source As String = Path.Combine(SystemProperty.AppPath, "new.jpg")
+            MakeJpeg(source, 640, 480)
+            Dim size As Size, changed As Boolean
+            Using dialog = AnswerFileDialog(source),
+                  viewer = OnViewer(Sub(v)
+                                        size = New Size(v.mainImageKit.ImageWidth, v.mainImageKit.ImageHeight)
+                                        changed = WaitFor(Function() v.undoMenuItem.Enabled)
+                                        v.saveMenuItem.PerformClick()
+                                    End Sub)
+                main.登録ToolStripMenuItem.PerformClick()
+            End Using
+            Assert.Equal(New Size(200, 150), size)
+            Assert.True(changed, "resize and watermark can be undone")
+            Assert.Empty(answers.Texts)
+            Assert.Equal("駅近", PhotoRows().Rows.Cast(Of DataRow)().Single(Function(r) CLng(r("表示順")) = 2)("簡易コメント"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PanWindowRulerAndGridWithItsSpacing()
+        Dim panShown As Boolean, ruler, grid As IMAGEKIT7Lib.UnitConstants, space As Integer, spanShown As Boolean
+        InViewer(Sub(v)
+                     v.ratio200MenuItem.PerformClick()
+                     v.panMenuItem.PerformClick()
+                     panShown = Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Text = "k1001p4.jpg" AndAlso f.Visible)
+                     v.rulerMenuItem.PerformClick()
+                     v.gridMenuItem.PerformClick()
+                     spanShown = v.spanToolUpDown.Visible
+                     v.spanToolUpDown.Value = 30
+                     ruler = v.mainImageKit.Grad
+                     grid = v.mainImageKit.Grid
+                     space = v.mainImageKit.GridSpace
+                     v.closeMenuItem.PerformClick()
+                 End Sub)
+        Assert.True(panShown)
+        Assert.Equal(IMAGEKIT7Lib.UnitConstants.UnitPixelConst, ruler)
+        Assert.Equal(IMAGEKIT7Lib.UnitConstants.UnitPixelConst, grid)
+        Assert.True(spanShown)
+        Assert.Equal(30, space)
+        Dim settings As String = File.ReadAllText(DefineCommon._SystemDataFile.Replace("\"c, "/"c))
+        For Each key In {"ShowPanWindow=1", "ShowRuler=1", "ShowGrid=1", "GridSpan=30"}
+            Assert.Contains(key, settings)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ToolPanelCloseButtonHidesIt()
         Dim shown As Boolean, collapsed As Boolean
         InViewer(Sub(v)
