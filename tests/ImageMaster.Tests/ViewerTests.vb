@@ -77,6 +77,8 @@ Public Class ViewerTests
     End Function
     <DllImport("libX11.so.6")> Private Shared Function XFlush(display As IntPtr) As Integer
     End Function
+    <DllImport("libX11.so.6")> Private Shared Function XCloseDisplay(display As IntPtr) As Integer
+    End Function
     <DllImport("libXtst.so.6")> Private Shared Function XTestFakeKeyEvent(display As IntPtr, keycode As UInteger, press As Boolean, delay As IntPtr) As Boolean
     End Function
 
@@ -104,7 +106,7 @@ Public Class ViewerTests
             Pump(60)
         Next
         XTestFakeButtonEvent(display, 1, False, IntPtr.Zero)
-        XFlush(display)
+        XCloseDisplay(display)
         Pump(200)
     End Sub
 
@@ -118,7 +120,7 @@ Public Class ViewerTests
         For Each c In codes.Reverse()
             XTestFakeKeyEvent(display, c, False, IntPtr.Zero)
         Next
-        XFlush(display)
+        XCloseDisplay(display)
     End Sub
 
     ''' <summary>A program folder as installed (with B_Temp), the command line the program was started with, and MainMaster shown with its grid.</summary>
