@@ -15,7 +15,7 @@ Namespace Global.RL3.Windows.Forms
     ''' its own: Show starts that thread, which calls Run; Run builds the form and shows it with
     ''' ShowDialog, which returns only when Close closes it. Message, Value, TopMost and AllowCancel
     ''' store the value (Run applies it to a new form) and pass it to a form that is up through
-    ''' Invoke. Only the members ProgressDialogEx, MainMaster and frmImageSelect use are here.
+    ''' BeginInvoke. Only the members ProgressDialogEx, MainMaster and frmImageSelect use are here.
     ''' </remarks>
     Public Class ProgressDialog
 
@@ -208,7 +208,7 @@ Namespace Global.RL3.Windows.Forms
             Loop
         End Sub
 
-        ''' <summary>Runs action on the form's thread if the form is up; does nothing otherwise.</summary>
+        ''' <summary>Runs action on the form's thread if the form is up, without waiting for it (a waiting Invoke can hang under Mono); does nothing otherwise.</summary>
         Private Sub InvokeOnForm(ByVal action As Action(Of ProgressDialogForm))
             Dim f As ProgressDialogForm = _form
             If f Is Nothing OrElse f.IsDisposed OrElse Not f.IsHandleCreated Then
@@ -216,7 +216,7 @@ Namespace Global.RL3.Windows.Forms
             End If
             Try
                 If f.InvokeRequired Then
-                    f.Invoke(New MethodInvoker(Sub() If Not f.IsDisposed Then action(f)))
+                    f.BeginInvoke(New MethodInvoker(Sub() If Not f.IsDisposed Then action(f)))
                 Else
                     action(f)
                 End If
