@@ -17,7 +17,8 @@ Public Class RoomDrawTests
         RegisterRoomDraw()
         Using answer As New MessageBoxAnswer(), form As New MainMaster()
             form.Show()
-            Assert.True(WaitFor(Function() form.Text.Contains("1001")))
+            ' The first grid load (Timer1) is over before the kind is switched.
+            Assert.True(WaitFor(Function() form.Text.Contains("1001") AndAlso Not form.Timer1.Enabled))
             form.rdbMode1.PerformClick()
             Assert.True(form.RoomDrawToolStripMenuItem.Available)
             form.RoomDrawToolStripMenuItem.PerformClick()
@@ -40,7 +41,8 @@ Public Class RoomDrawTests
         RegisterRoomDraw()
         Using answer As New MessageBoxAnswer(), form As New MainMaster()
             form.Show()
-            Assert.True(WaitFor(Function() form.Text.Contains("1001")))
+            ' The first grid load (Timer1) is over before the kind is switched.
+            Assert.True(WaitFor(Function() form.Text.Contains("1001") AndAlso Not form.Timer1.Enabled))
             form.rdbMode1.PerformClick()
             form.RoomDrawToolStripMenuItem.PerformClick()
             Assert.True(WaitFor(Function() ViewerTests.Tiles(form).Length = 1))

@@ -22,7 +22,9 @@ Public Module TestData
             p.WaitForExit()
         End Using
         ImageMaster.SystemProperty.AppPath = folder
+        ' The command line of a plain start for the sample property; a test's own switches follow.
         ImageMaster.DefineCommon._DreamBukkenNo = "1001"
+        ImageMaster.DefineCommon._DreamEditMode = 0
         Return folder
     End Function
 End Module
