@@ -39,8 +39,6 @@ Namespace Global.RL3.Windows.Forms
         ' Set by Close. Until then Form_Closing refuses to close the window (Alt+F4 and the like),
         ' since the job that owns it is still running.
         Private _closeRequested As Boolean = False
-        ' Set by the cancel button. No caller reads it yet: both pass AllowCancel = False.
-        Private _canceled As Boolean = False
 
         ''' <summary>Shows the dialog over owner and returns once it is up.</summary>
         Public Sub Show(ByVal owner As Form)
@@ -51,7 +49,6 @@ Namespace Global.RL3.Windows.Forms
 
             _ownerForm = owner
             _closeRequested = False
-            _canceled = False
             _activated.Reset()
 
             _thread = New Thread(AddressOf ThreadMain)
@@ -162,9 +159,8 @@ Namespace Global.RL3.Windows.Forms
             _form.Dispose()
         End Sub
 
-        ''' <summary>The cancel button: records the request and disables the button.</summary>
+        ''' <summary>The cancel button: disables itself (no caller asks whether the job was cancelled).</summary>
         Protected Sub CanceledButton_Click(ByVal sender As Object, ByVal e As EventArgs)
-            _canceled = True
             If _form IsNot Nothing Then
                 _form.CanceledButton.Enabled = False
             End If
