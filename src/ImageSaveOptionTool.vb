@@ -714,7 +714,7 @@ Public Class ImageSaveOptionTool
             End If
             ' Opens the temporary file with the program associated with it. Failures are only
             ' logged.
-            Process.Start(_ownerForm._temporaryFile)
+            Utils.OpenWithAssociatedProgram(_ownerForm._temporaryFile)
         Catch ex As Exception
             Logger.LogWrite(Me.Name + ".testImageKit_DblClick", Logger.MessageType.Err, ex)
         End Try

@@ -78,4 +78,16 @@ Public Class Utils
         Return str
     End Function
 
+    ''' <summary>
+    ''' Opens the file in the program associated with it. Mono's shell execute gives up before it
+    ''' hands a document to xdg-open, so there xdg-open itself is started with the file.
+    ''' </summary>
+    Public Shared Sub OpenWithAssociatedProgram(ByVal fileName As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & fileName.Replace("\", "/") & """")
+        Else
+            Process.Start(fileName)
+        End If
+    End Sub
+
 End Class

@@ -851,13 +851,13 @@ Partial Public Class frmImageShow
 				Case DirectCast(sender, ToolStripMenuItem) Is explorerSourceMenuItem
 					' Opens the untouched source file in its associated application, not the
 					' edited image.
-					Process.Start(_originalFile)
+					Utils.OpenWithAssociatedProgram(_originalFile)
 
 				Case DirectCast(sender, ToolStripMenuItem) Is explorerEditableMenuItem
 					' The editable copy is first written to _temporaryFile with the current save
 					' options. If that save fails, nothing is opened.
 					If Not QualitySave(_temporaryFile, _saveOptionTool.SaveParam, ImageDefine.SaveDeviceType.File) Then Return
-					Process.Start(_temporaryFile)
+					Utils.OpenWithAssociatedProgram(_temporaryFile)
 			End Select
 
 		Catch ex As Exception

@@ -455,4 +455,42 @@ Public Class ViewerTests
         End Using
     End Sub
 
+    ''' <summary>Waits for the image viewer that xdg-open hands images to here (feh) to show a file whose path ends with fileEnd, then closes it.</summary>
+    Private Shared Function OutsideViewerShowed(fileEnd As String) As Boolean
+        Dim shown As Process = Nothing
+        WaitFor(Function()
+                    shown = Process.GetProcessesByName("feh").FirstOrDefault(
+                        Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").TrimEnd(ChrW(0)).EndsWith(fileEnd))
+                    Return shown IsNot Nothing
+                End Function)
+        If shown IsNot Nothing Then shown.Kill()
+        Return shown IsNot Nothing
+    End Function
+
+    <Fact>
+    Public Sub OutsideProgramShowsTheSourceAndTheEditedImage()
+        Using answer As New MessageBoxAnswer(), main = StartMain()
+            Dim source, edited, preview As Boolean
+            Using viewer = OnViewer(Sub(v)
+                                        Dim temporary As String = v._temporaryFile.Replace("\", "/")
+                                        v.explorerSourceMenuItem.PerformClick()
+                                        source = OutsideViewerShowed(Path.Combine("B_Jpeg", "4", "k1001p4.jpg"))
+                                        v.explorerEditableMenuItem.PerformClick()
+                                        edited = OutsideViewerShowed(temporary)
+                                        v.saveOptionMenuItem.PerformClick()
+                                        Dim tool = ShownTool(Of ImageSaveOptionTool)(v)
+                                        GetType(ImageSaveOptionTool).GetMethod("testImageKit_DblClick", Hidden).Invoke(tool,
+                                            New Object() {tool.testImageKit, EventArgs.Empty})
+                                        preview = OutsideViewerShowed(temporary)
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.True(source)
+            Assert.True(edited)
+            Assert.True(preview)
+            Assert.Empty(answer.Texts)
+        End Using
+    End Sub
+
 End Class
