@@ -148,7 +148,7 @@ Public Class ViewerTests
             New Object() {Tiles(main)(0), New MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0)})
     End Sub
 
-    ''' <summary>Runs action once on the viewer when it is shown with its image; then, unless the action closed it, closes it.</summary>
+    ''' <summary>Runs action once on the viewer when it is shown with its image; the action closes it.</summary>
     Friend Shared Function OnViewer(action As Action(Of frmImageShow)) As Timer
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick,
