@@ -1567,25 +1567,8 @@ Public Class ImageMaker
             ' Equal dpi, or a dpi of 0 on either axis, leaves the image unchanged.
             If .Xdpi = .Ydpi Or .Xdpi = 0 Or .Ydpi = 0 Then Exit Sub
 
-            Dim w As Long = .ImageWidth, h As Long = .ImageHeight, dpi As Integer, ratio As Double
-
-            If .Xdpi > .Ydpi Then
-                dpi = .Xdpi
-                ratio = .Xdpi / .Ydpi
-                h = CInt(h * ratio)
-                If h > 4096 Then
-                    w = CInt(w * (w / h))
-                    h = 4096
-                End If
-            Else
-                dpi = .Ydpi
-                ratio = .Ydpi / .Xdpi
-                w = CInt(w * ratio)
-                If w > 4096 Then
-                    h = CInt(h * (h / w))
-                    w = 4096
-                End If
-            End If
+            Dim w As Long = .ImageWidth, h As Long = .ImageHeight
+            Dim dpi As Integer = AdjustDpiSize(.Xdpi, .Ydpi, w, h)
 
             ' With source False, the resize works on the current image. m_SourceHandle is then
             ' refreshed so that later source-based resizes start from the corrected image.
@@ -1598,6 +1581,33 @@ Public Class ImageMaker
             End If
         End With
     End Sub
+
+    ''' <summary>
+    '''縦横の解像度をそろえた寸法(w, h に返す)と、そろえた解像度(高い方)
+    ''' </summary>
+    ''' <remarks>ImageMaker と frmImageShow の OpenAdjustDpi が使う</remarks>
+    Friend Shared Function AdjustDpiSize(ByVal xdpi As Integer, ByVal ydpi As Integer, ByRef w As Long, ByRef h As Long) As Integer
+        Dim dpi As Integer, ratio As Double
+
+        If xdpi > ydpi Then
+            dpi = xdpi
+            ratio = xdpi / ydpi
+            h = CInt(h * ratio)
+            If h > 4096 Then
+                w = CInt(w * (w / h))
+                h = 4096
+            End If
+        Else
+            dpi = ydpi
+            ratio = ydpi / xdpi
+            w = CInt(w * ratio)
+            If w > 4096 Then
+                h = CInt(h * (h / w))
+                w = 4096
+            End If
+        End If
+        Return dpi
+    End Function
 
     ''' <summary>
     '''リサイズ実行

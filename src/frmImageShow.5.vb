@@ -602,25 +602,8 @@ Partial Public Class frmImageShow
             ' Equal dpi, or a dpi of 0 on either axis, leaves the image unchanged.
             If .Xdpi = .Ydpi Or .Xdpi = 0 Or .Ydpi = 0 Then Exit Sub
 
-            Dim w As Long = .ImageWidth, h As Long = .ImageHeight, dpi As Integer, ratio As Double
-
-            If .Xdpi > .Ydpi Then
-                dpi = .Xdpi
-                ratio = .Xdpi / .Ydpi
-                h = CInt(h * ratio)
-                If h > 4096 Then
-                    w = CInt(w * (w / h))
-                    h = 4096
-                End If
-            Else
-                dpi = .Ydpi
-                ratio = .Ydpi / .Xdpi
-                w = CInt(w * ratio)
-                If w > 4096 Then
-                    h = CInt(h * (h / w))
-                    w = 4096
-                End If
-            End If
+            Dim w As Long = .ImageWidth, h As Long = .ImageHeight
+            Dim dpi As Integer = ImageMaker.AdjustDpiSize(.Xdpi, .Ydpi, w, h)
 
             ' With source False, the resize works on the current image. _sourceHandle is then
             ' refreshed so that later source-based resizes start from the corrected image.
