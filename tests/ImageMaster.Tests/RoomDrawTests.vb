@@ -11,15 +11,22 @@ Public Class RoomDrawTests
         End Using
     End Sub
 
+    ''' <summary>A new program folder with RoomDraw registered, and MainMaster shown on the 間取 kind.</summary>
+    Private Shared Function StartOnFloorPlans() As MainMaster
+        NewProgramFolder()
+        RegisterRoomDraw()
+        Dim form As New MainMaster()
+        form.Show()
+        ' The first grid load (Timer1) is over before the kind is switched.
+        Assert.True(WaitFor(Function() form.Text.Contains("1001") AndAlso Not form.Timer1.Enabled))
+        form.rdbMode1.PerformClick()
+        Return form
+    End Function
+
     <Fact>
     Public Sub RoomDrawRegistersANewFloorPlan()
-        Dim folder As String = NewProgramFolder()
-        RegisterRoomDraw()
-        Using answer As New MessageBoxAnswer(), form As New MainMaster()
-            form.Show()
-            ' The first grid load (Timer1) is over before the kind is switched.
-            Assert.True(WaitFor(Function() form.Text.Contains("1001") AndAlso Not form.Timer1.Enabled))
-            form.rdbMode1.PerformClick()
+        Using answer As New MessageBoxAnswer(), form = StartOnFloorPlans()
+            Dim folder As String = SystemProperty.AppPath
             Assert.True(form.RoomDrawToolStripMenuItem.Available)
             form.RoomDrawToolStripMenuItem.PerformClick()
 
@@ -37,13 +44,8 @@ Public Class RoomDrawTests
 
     <Fact>
     Public Sub FloorPlanEditInTheViewerHandsThePlanToRoomDraw()
-        Dim folder As String = NewProgramFolder()
-        RegisterRoomDraw()
-        Using answer As New MessageBoxAnswer(), form As New MainMaster()
-            form.Show()
-            ' The first grid load (Timer1) is over before the kind is switched.
-            Assert.True(WaitFor(Function() form.Text.Contains("1001") AndAlso Not form.Timer1.Enabled))
-            form.rdbMode1.PerformClick()
+        Using answer As New MessageBoxAnswer(), form = StartOnFloorPlans()
+            Dim folder As String = SystemProperty.AppPath
             form.RoomDrawToolStripMenuItem.PerformClick()
             Assert.True(WaitFor(Function() ViewerTests.Tiles(form).Length = 1))
 
