@@ -563,7 +563,7 @@ Public Class ImageCommentSettingTool
         End If
 
         For i As Integer = 0 To 4
-            Me.Panel1.Controls("rbMode" & (i + 1).ToString).BackColor = System.Drawing.ColorTranslator.FromWin32(-2147483633)
+            Me.Panel1.Controls("rbMode" & (i + 1).ToString).BackColor = System.Drawing.SystemColors.Control
         Next
 
         ' Highlighting happens before the flag test, so a selection made in code by Read still

@@ -298,6 +298,8 @@ Partial Public Class MainMaster
                    "指定された物件が見つかりませんでした。", MsgBoxStyle.Critical, "画像マスタ起動失敗")
             DefineCommon._db.DBClose()
             DefineCommon._db = Nothing
+            ' The start failed: closing the main form ends the program.
+            Me.Close()
             Exit Sub
         End If
 
@@ -1682,6 +1684,9 @@ Code_ExitProc:
                                     LoadImageData()
                                     Exit Do
                                 End If
+                                ' Run could not start RoomDraw and said why: the main window comes back.
+                                Me.Show()
+                                Exit Do
                             End With
                         Else
                             '更新(削除OK)
@@ -1885,9 +1890,11 @@ Code_ExitProc:
         intSelectCount = ShiftCtrl_ImageSelect(blnShiftKey, blnCtrlKey)       ' Shift,Ctrlモード
 
         ' A box still selected at this point can only be one kept by Ctrl, and clicking it
-        ' deselects it.
+        ' deselects it. When one box is left selected, the panel below shows that one.
         If m_DynamicUC(index).ImageSelect = True Then
             m_DynamicUC(index).ImageSelect = False
+            intSelectCount -= 1
+            If intSelectCount = 1 Then index = ControlSelectCheck()
         ElseIf blnShiftKey = True And m_LastClickImage <> -1 Then
             Dim intFirst As Integer = 0
             Dim intLast As Integer = 0
@@ -2875,6 +2882,9 @@ Code_ExitProc:
     Private Sub pbImageSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbImageSave.Click
         Dim imk As ImageMaker
         Dim imgCtl() As String
+        ' A group selection (several images, 全選択, 反転) clears and locks the comment boxes; read
+        ' before the form is disabled, which disables them all.
+        Dim blnGroupSelect As Boolean = Not txtComment.Enabled
 
         Me.Enabled = False
         imk = New ImageMaker
@@ -2887,8 +2897,8 @@ Code_ExitProc:
             If imgCtl(0) <> "" Then
                 With imk
                     .ChangeNumber = imgCtl
-                    ' 複数選択時の処理
-                    If imgCtl.Length > 1 Then
+                    ' 複数選択時の処理, also for a group selection that left one image
+                    If imgCtl.Length > 1 Or blnGroupSelect Then
                         .AllSelect = True
                         .Comment = String.Empty
                         .EasyComment = String.Empty

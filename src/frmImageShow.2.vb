@@ -509,6 +509,12 @@ Partial Public Class frmImageShow
                     fileSeparator3.Visible = False
                     stripSeparator2.Visible = False
                     stripSeparator3.Visible = False
+                    ' A hidden item's shortcut key still runs it, so the hidden ones lose theirs.
+                    openMenuItem.ShortcutKeys = Keys.None
+                    saveMenuItem.ShortcutKeys = Keys.None
+                    deleteMenuItem.ShortcutKeys = Keys.None
+                    undoMenuItem.ShortcutKeys = Keys.None
+                    redoMenuItem.ShortcutKeys = Keys.None
                 End If
         End Select
 

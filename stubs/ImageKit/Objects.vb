@@ -34,6 +34,7 @@ Namespace IMAGEKIT7Lib
         Private _fileMaxPage As Integer
         Private _fileType As Integer
         Private _rawData As Integer
+        Private _exifBigEndian As Boolean
 
         Friend Sub New(kit As ImageKit)
             _kit = kit
@@ -137,6 +138,8 @@ Namespace IMAGEKIT7Lib
             _fileSize = bytes.Length
             _fileMaxPage = pages
             _fileType = FileTypeOf(img, bytes)
+            ' The TIFF header of a JPEG's Exif block: "MM" is big-endian, "II" little-endian.
+            _exifBigEndian = System.Text.Encoding.ASCII.GetString(bytes, 0, Math.Min(bytes.Length, 65536)).Contains("Exif" & ChrW(0) & ChrW(0) & "MM")
             Return img
         End Function
 
@@ -181,10 +184,10 @@ Namespace IMAGEKIT7Lib
                     ' the system's separators), not from a stream.
                     Try
                         Using tags As Image = Image.FromFile(FileName.Replace("\"c, Path.DirectorySeparatorChar))
-                            _exif.Read(tags)
+                            _exif.Read(tags, _exifBigEndian)
                         End Using
                     Catch ex As Exception
-                        _exif.Read(img)
+                        _exif.Read(img, _exifBigEndian)
                     End Try
                     _kit.ReplaceImage(0, ImageKit.CopyBitmap(img))
                 End Using
@@ -322,6 +325,10 @@ Namespace IMAGEKIT7Lib
 
         Private ReadOnly _kit As ImageKit
         Private _outImgHandle As Integer
+        ' The last watermark: its arguments, a copy of the image it was set on, and the image it gave.
+        Private _secretKey As String
+        Private _secretBase As Bitmap
+        Private _secretResult As Bitmap
 
         Friend Sub New(kit As ImageKit)
             _kit = kit
@@ -497,7 +504,16 @@ Namespace IMAGEKIT7Lib
                                        reserved1 As Integer, reserved2 As Integer, level As Integer,
                                        left As Integer, top As Integer, right As Integer, bottom As Integer) As Boolean
             If String.IsNullOrEmpty(text) OrElse fontSize <= 0 OrElse right <= left OrElse bottom <= top Then Return _kit.Fail(ImageKit.ErrParameter)
+            Dim key As String = String.Join(",", text, fontName, fontSize, bold, italic, underline, strikeout, level, left, top, right, bottom)
             Return Run(Function(source)
+                           ' The same mark set again on the image it gave is set anew on the image
+                           ' before it, so repeated passes keep the opacity of the level.
+                           If key <> _secretKey OrElse source IsNot _secretResult Then
+                               _secretBase?.Dispose()
+                               _secretBase = ImageKit.CopyBitmap(source)
+                               _secretKey = key
+                           End If
+                           source = _secretBase
                            Dim area As Rectangle = Rectangle.FromLTRB(left, top, right, bottom)
                            area.Intersect(New Rectangle(0, 0, source.Width, source.Height))
                            If area.Width <= 0 OrElse area.Height <= 0 Then Return Nothing
@@ -516,6 +532,7 @@ Namespace IMAGEKIT7Lib
                                g.SetClip(area)
                                g.DrawString(text, font, brush, area, format)
                            End Using
+                           _secretResult = bmp
                            Return bmp
                        End Function, hImage)
         End Function
@@ -671,9 +688,12 @@ Namespace IMAGEKIT7Lib
 
         Private _items As New Dictionary(Of Integer, PropertyItem)
         Private _isJpeg As Boolean
+        Private _bigEndian As Boolean
 
-        Friend Sub Read(img As Image)
+        ' libgdiplus hands the tag values over in the byte order of the file's Exif block.
+        Friend Sub Read(img As Image, bigEndian As Boolean)
             _isJpeg = img.RawFormat.Guid = ImageFormat.Jpeg.Guid
+            _bigEndian = bigEndian
             _items = img.PropertyItems.ToDictionary(Function(p) p.Id)
         End Sub
 
@@ -691,7 +711,14 @@ Namespace IMAGEKIT7Lib
         Private Function Rational(id As Integer, index As Integer, part As Integer) As Integer
             Dim value As Byte() = Bytes(id)
             Dim offset As Integer = index * 8 + part * 4
-            Return If(value.Length >= offset + 4, CInt(BitConverter.ToUInt32(value, offset)), 0)
+            Return If(value.Length >= offset + 4, CInt(Number(value, offset, 4)), 0)
+        End Function
+
+        ' The unsigned number of size bytes (2 or 4) at offset, in the file's byte order.
+        Private Function Number(value As Byte(), offset As Integer, size As Integer) As Long
+            Dim part As Byte() = value.Skip(offset).Take(size).ToArray()
+            If _bigEndian Then Array.Reverse(part)
+            Return If(size = 2, BitConverter.ToUInt16(part, 0), BitConverter.ToUInt32(part, 0))
         End Function
 
         ' "N 35/1 40/1 1234/100"
@@ -718,7 +745,7 @@ Namespace IMAGEKIT7Lib
         Public ReadOnly Property ISOSpeedRatings As Integer
             Get
                 Dim value As Byte() = Bytes(&H8827)
-                Return If(value.Length >= 2, CInt(BitConverter.ToUInt16(value, 0)), 0)
+                Return If(value.Length >= 2, CInt(Number(value, 0, 2)), 0)
             End Get
         End Property
 

@@ -88,6 +88,7 @@ Public Class MainMasterTests
             form.Show()
             Assert.True(WaitFor(Function() answer.Texts.Count > 0))
             Assert.Contains("指定された物件が見つかりませんでした", answer.Texts(0))
+            Assert.True(WaitFor(Function() form.IsDisposed), "the program ends after the start failure")
         End Using
     End Sub
 
@@ -194,6 +195,32 @@ Public Class MainMasterTests
             Assert.Equal("1,1,1,1", Selected(form))
             ClickTile(shown(0), Keys.ControlKey)
             Assert.Equal("0,1,1,1", Selected(form))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASelectionNarrowedToOneImageShowsItAndSaveKeepsItsComments()
+        For order = 1 To 3
+            AddImage(2, order, 0, 0, $"B_Jpeg\{order + 3}\k1001p{order + 3}.jpg")
+        Next
+        Using answer As New MessageBoxAnswer(DialogResult.No), form = Start(3)
+            Dim shown = Tiles(form)
+            ClickTile(shown(0))
+            ClickTile(shown(2), Keys.ControlKey)
+            ClickTile(shown(0), Keys.ControlKey)
+            Assert.Equal("0,0,1", Selected(form))
+            Assert.True(form.txtComment.Enabled)
+            Assert.Equal({"コメント3", "簡易3"}, {form.txtComment.Text, form.txtKaniComment.Text})
+            ClickTile(shown(2))
+            Assert.Empty(answer.Texts)
+
+            ' 反転 leaves one image: its comment boxes are cleared, and 保存 keeps its comments
+            ClickTile(shown(1), Keys.ControlKey)
+            form.反転ToolStripMenuItem.PerformClick()
+            Assert.Equal("1,0,0", Selected(form))
+            Assert.Equal("", form.txtComment.Text)
+            form.pbImageSave.PerformClick()
+            Assert.Equal({"コメント1", "簡易1"}, {Row(2, 1)("コメント"), Row(2, 1)("簡易コメント")})
         End Using
     End Sub
 

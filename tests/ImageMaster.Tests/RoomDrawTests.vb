@@ -66,4 +66,25 @@ Public Class RoomDrawTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FloorPlanEditWithRoomDrawGoneBringsTheMainWindowBack()
+        Using answer As New MessageBoxAnswer(), form = StartOnFloorPlans()
+            form.RoomDrawToolStripMenuItem.PerformClick()
+            Assert.True(WaitFor(Function() ViewerTests.Tiles(form).Length = 1))
+            ' RoomDraw3's folder is gone, its registry values stay
+            Dim environment = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\PHOTRON\ROOMDRAW3\ENVIRONMENT")
+            Dim installed = environment.GetValue("Plot Dir")
+            environment.SetValue("Plot Dir", Path.Combine(SystemProperty.AppPath, "RoomDraw3"))
+            Try
+                Using viewer = ViewerTests.OnViewer(Sub(v) v.RoomDrawToolStripButton.PerformClick())
+                    ViewerTests.DoubleClickTile(form)
+                End Using
+            Finally
+                environment.SetValue("Plot Dir", installed)
+            End Try
+            Assert.Contains("RoomDraw3がインストールされていません", answer.Texts.Single())
+            Assert.True(form.Visible)
+        End Using
+    End Sub
+
 End Class

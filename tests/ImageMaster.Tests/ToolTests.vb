@@ -119,8 +119,8 @@ Public Class ToolTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub WatermarkDrawsTheTextInTheChosenRegion()
+    ''' <summary>Sets a dark watermark (the tool's default tone) at the opacity and saves; the pixels changed inside and outside its region, and the darkest one inside it (R+G+B).</summary>
+    Private Shared Function Watermark(opacity As Integer) As Integer()
         Dim region As Rectangle, file As String = Nothing, original As Bitmap = Nothing
         InViewer(Sub(v)
                      file = Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg")
@@ -128,24 +128,35 @@ Public Class ToolTests
                      v.secretMenuItem.PerformClick()
                      Dim tool = ShownTool(Of ImageSecretTool)(v)
                      tool.stringTextBox.Text = "SAMPLE"
-                     tool.opacityUpDown.Value = 100
+                     tool.opacityUpDown.Value = opacity
                      tool.executeButton.PerformClick()
                      region = Rectangle.FromLTRB(v.mainImageKit.RectLeft, v.mainImageKit.RectTop, v.mainImageKit.RectRight, v.mainImageKit.RectBottom)
                      v.saveMenuItem.PerformClick()
                  End Sub)
-        Dim changedInside As Integer, changedOutside As Integer
+        Dim changedInside As Integer, changedOutside As Integer, darkest As Integer = 765
         Using before As Bitmap = original, saved As New Bitmap(file)
-            For y As Integer = 0 To 299 Step 2
-                For x As Integer = 0 To 399 Step 2
+            For y As Integer = 0 To 299
+                For x As Integer = 0 To 399
                     Dim a = before.GetPixel(x, y), b = saved.GetPixel(x, y)
                     If Math.Abs(CInt(a.R) - b.R) + Math.Abs(CInt(a.G) - b.G) + Math.Abs(CInt(a.B) - b.B) > 90 Then
                         If region.Contains(x, y) Then changedInside += 1 Else changedOutside += 1
                     End If
+                    If region.Contains(x, y) Then darkest = Math.Min(darkest, CInt(b.R) + b.G + b.B)
                 Next
             Next
         End Using
-        Assert.True(changedInside > 20, changedInside & " changed in " & region.ToString())
-        Assert.Equal(0, changedOutside)
+        Return {changedInside, changedOutside, darkest}
+    End Function
+
+    <Fact>
+    Public Sub WatermarkDrawsTheTextInTheChosenRegionAtItsOpacity()
+        Dim full = Watermark(100)
+        Assert.True(full(0) > 20, full(0) & " changed in the region")
+        Assert.Equal(0, full(1))
+        Assert.True(full(2) < 60, "a full mark is black: " & full(2))
+        Dim faint = Watermark(30)
+        Assert.True(faint(0) > 20, faint(0) & " changed in the region")
+        Assert.True(faint(2) > 200, "the picture shows through a 30 % mark: " & faint(2))
     End Sub
 
     ''' <summary>The screen point over image pixel p, for an image shown unscaled in the viewer.</summary>
@@ -221,9 +232,14 @@ Public Class ToolTests
     <Fact>
     Public Sub SlotDefaultsAreWrittenAndANewImageIsResizedWatermarkedAndCommentedByThem()
         Using answers As New MessageBoxAnswer(), main = StartMain()
+            Dim buttonFace As Integer
             Using viewer = OnViewer(Sub(v)
                                         v.commentSettingMenuItem.PerformClick()
-                                        ShownTool(Of ImageCommentSettingTool)(v).DataGridView1.Rows(5).Cells("コメント").Value = "駅近"
+                                        Dim commentSetting = ShownTool(Of ImageCommentSettingTool)(v)
+                                        commentSetting.rbMode2.Checked = True
+                                        buttonFace = commentSetting.rbMode1.BackColor.ToArgb()
+                                        commentSetting.rbMode1.Checked = True
+                                        commentSetting.DataGridView1.Rows(5).Cells("コメント").Value = "駅近"
                                         v.resizeSettingMenuItem.PerformClick()
                                         ShownTool(Of ImageResizeSettingTool)(v).chkGazo2.Checked = True
                                         v.secretSettingMenuItem.PerformClick()
@@ -240,6 +256,7 @@ Public Class ToolTests
                                     End Sub)
                 DoubleClickTile(main)
             End Using
+            Assert.Equal(SystemColors.Control.ToArgb(), buttonFace)   ' an unselected kind button
             Dim settings As String = File.ReadAllText(DefineCommon._SystemDataFile.Replace("\"c, "/"c))
             Assert.Contains("ResSet5=1", settings)
             Assert.Contains("Set5=1", settings)

@@ -43,15 +43,18 @@ Public Class ViewerTests
         End Using
     End Function
 
-    ''' <summary>Adds an Exif block with GPS data (35°40'12.34"N 139°45'30"E, WGS-84) to a JPEG, as a camera writes it.</summary>
-    Friend Shared Sub AddGps(path As String)
+    ''' <summary>Adds an Exif block with GPS data (35°40'12.34"N 139°45'30"E, WGS-84) to a JPEG, as a camera writes it, in either byte order.</summary>
+    Friend Shared Sub AddGps(path As String, Optional bigEndian As Boolean = False)
         Dim tiff As New List(Of Byte)
-        Dim u16 = Sub(v As Integer) tiff.AddRange(BitConverter.GetBytes(CUShort(v)))
-        Dim u32 = Sub(v As Long) tiff.AddRange(BitConverter.GetBytes(CUInt(v)))
+        Dim ordered = Sub(bytes As Byte()) tiff.AddRange(If(bigEndian, bytes.Reverse(), bytes))
+        Dim u16 = Sub(v As Integer) ordered(BitConverter.GetBytes(CUShort(v)))
+        Dim u32 = Sub(v As Long) ordered(BitConverter.GetBytes(CUInt(v)))
+        ' Bytes and characters that fit in the entry stand there as they are; anything else is a number.
         Dim entry = Sub(tag As Integer, type As Integer, count As Integer, value As Long)
-                        u16(tag) : u16(type) : u32(count) : u32(value)
+                        u16(tag) : u16(type) : u32(count)
+                        If type <= 2 AndAlso count <= 4 Then tiff.AddRange(BitConverter.GetBytes(CUInt(value))) Else u32(value)
                     End Sub
-        tiff.AddRange({&H49, &H49, &H2A, 0}) : u32(8)
+        tiff.AddRange(If(bigEndian, New Byte() {&H4D, &H4D, 0, &H2A}, New Byte() {&H49, &H49, &H2A, 0})) : u32(8)
         u16(1) : entry(&H8825, 4, 1, 26) : u32(0)      ' IFD0: where the GPS IFD is
         Dim data As Integer = 26 + 2 + 6 * 12 + 4
         u16(6)
@@ -407,13 +410,27 @@ Public Class ViewerTests
     Public Sub ReadOnlyModeOpensTheViewerWithoutEditing()
         Using answer As New MessageBoxAnswer(), main = StartMain(editMode:=2)
             Dim available As New List(Of Boolean)
-            Using viewer = OnViewer(Sub(v)
+            Using closeLater As New Timer With {.Interval = 1000},
+                  viewer = OnViewer(Sub(v)
                                         available.AddRange({v.saveMenuItem.Available, v.deleteMenuItem.Available, v.imageMenuItem.Available, v.printMenuItem.Available})
-                                        v.closeMenuItem.PerformClick()
+                                        ' The hidden items' shortcut keys run none of them. The viewer's own message
+                                        ' loop takes the keys (it runs shortcuts, DoEvents does not); then it closes.
+                                        v.Activate()
+                                        v.mainImageKit.Focus()
+                                        PressKeys(&HFFE3, AscW("d"c))   ' Control_L, d
+                                        PressKeys(&HFFE3, AscW("s"c))
+                                        AddHandler closeLater.Tick, Sub()
+                                                                        closeLater.Stop()
+                                                                        If v.Visible Then v.closeMenuItem.PerformClick()
+                                                                    End Sub
+                                        closeLater.Start()
                                     End Sub)
                 DoubleClickTile(main)
             End Using
             Assert.Equal({False, False, False, True}, available)
+            Assert.Empty(answer.Texts)
+            Assert.True(File.Exists(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg")))
+            Assert.Equal(1, PhotoRows().Rows.Count)
         End Using
     End Sub
 
@@ -437,10 +454,12 @@ Public Class ViewerTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ShiftCtrlCShowsTheGpsInformation()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub ShiftCtrlCShowsTheGpsInformation(bigEndian As Boolean)
         Using answer As New MessageBoxAnswer(), main = StartMain()
-            AddGps(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg"))
+            AddGps(Path.Combine(SystemProperty.AppPath, "B_Jpeg", "4", "k1001p4.jpg"), bigEndian)
             Using viewer = OnViewer(Sub(v)
                                         v.Activate()
                                         v.mainImageKit.Focus()
@@ -451,6 +470,7 @@ Public Class ViewerTests
                 DoubleClickTile(main)
             End Using
             Assert.Contains("Latitude：N 35/1 40/1 1234/100", answer.Texts.Single())
+            Assert.Contains("Longitude：E 139/1 45/1 30/1", answer.Texts.Single())
             Assert.Contains("MapDatum：WGS-84", answer.Texts.Single())
         End Using
     End Sub
