@@ -153,7 +153,6 @@ Partial Class ImageResizeTool
         Me.specHeightUpDown.Name = "specHeightUpDown"
         Me.specHeightUpDown.Size = New System.Drawing.Size(60, 19)
         Me.specHeightUpDown.TabIndex = 6
-        Me.specHeightUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'ratioUpDown
         '
@@ -165,7 +164,6 @@ Partial Class ImageResizeTool
         Me.ratioUpDown.Name = "ratioUpDown"
         Me.ratioUpDown.Size = New System.Drawing.Size(60, 19)
         Me.ratioUpDown.TabIndex = 8
-        Me.ratioUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.ratioUpDown.Value = New Decimal(New Integer() {1, 0, 0, 65536})
         '
         'specWidthUpDown
@@ -175,7 +173,6 @@ Partial Class ImageResizeTool
         Me.specWidthUpDown.Name = "specWidthUpDown"
         Me.specWidthUpDown.Size = New System.Drawing.Size(60, 19)
         Me.specWidthUpDown.TabIndex = 4
-        Me.specWidthUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'ratioRadioButton
         '

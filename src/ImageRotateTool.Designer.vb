@@ -269,7 +269,6 @@ Partial Class ImageRotateTool
         Me.angleUpDown.Name = "angleUpDown"
         Me.angleUpDown.Size = New System.Drawing.Size(60, 19)
         Me.angleUpDown.TabIndex = 1
-        Me.angleUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'ImageRotateTool
         '

@@ -107,7 +107,7 @@ Partial Class ImageSaveOptionTool
         Me.saveBeforeLabel.BackColor = System.Drawing.Color.Transparent
         Me.saveBeforeLabel.Location = New System.Drawing.Point(30, 69)
         Me.saveBeforeLabel.Name = "saveBeforeLabel"
-        Me.saveBeforeLabel.Size = New System.Drawing.Size(200, 12)
+        Me.saveBeforeLabel.Size = New System.Drawing.Size(200, 15)
         Me.saveBeforeLabel.TabIndex = 2
         Me.saveBeforeLabel.Text = "1000バイト"
         Me.saveBeforeLabel.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -117,7 +117,7 @@ Partial Class ImageSaveOptionTool
         Me.saveAfterLabel.BackColor = System.Drawing.Color.Transparent
         Me.saveAfterLabel.Location = New System.Drawing.Point(30, 115)
         Me.saveAfterLabel.Name = "saveAfterLabel"
-        Me.saveAfterLabel.Size = New System.Drawing.Size(200, 12)
+        Me.saveAfterLabel.Size = New System.Drawing.Size(200, 15)
         Me.saveAfterLabel.TabIndex = 5
         Me.saveAfterLabel.Text = "1000バイト"
         Me.saveAfterLabel.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -236,7 +236,6 @@ Partial Class ImageSaveOptionTool
         Me.filesizeUpDown.Name = "filesizeUpDown"
         Me.filesizeUpDown.Size = New System.Drawing.Size(50, 19)
         Me.filesizeUpDown.TabIndex = 1
-        Me.filesizeUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.filesizeUpDown.Value = New Decimal(New Integer() {100, 0, 0, 0})
         '
         'filesizeRadioButton

@@ -134,7 +134,6 @@ Partial Class ImageSecretTool
         Me.opacityUpDown.Name = "opacityUpDown"
         Me.opacityUpDown.Size = New System.Drawing.Size(60, 19)
         Me.opacityUpDown.TabIndex = 4
-        Me.opacityUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label3
         '
@@ -328,7 +327,6 @@ Partial Class ImageSecretTool
         Me.heightUpDown.Name = "heightUpDown"
         Me.heightUpDown.Size = New System.Drawing.Size(60, 19)
         Me.heightUpDown.TabIndex = 6
-        Me.heightUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label6
         '
@@ -346,7 +344,6 @@ Partial Class ImageSecretTool
         Me.widthUpDown.Name = "widthUpDown"
         Me.widthUpDown.Size = New System.Drawing.Size(60, 19)
         Me.widthUpDown.TabIndex = 4
-        Me.widthUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label5
         '

@@ -127,7 +127,6 @@ Partial Class ImageTrimTool
         Me.bottomUpDown.Name = "bottomUpDown"
         Me.bottomUpDown.Size = New System.Drawing.Size(60, 19)
         Me.bottomUpDown.TabIndex = 7
-        Me.bottomUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'rightUpDown
         '
@@ -136,7 +135,6 @@ Partial Class ImageTrimTool
         Me.rightUpDown.Name = "rightUpDown"
         Me.rightUpDown.Size = New System.Drawing.Size(60, 19)
         Me.rightUpDown.TabIndex = 5
-        Me.rightUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'leftUpDown
         '
@@ -145,7 +143,6 @@ Partial Class ImageTrimTool
         Me.leftUpDown.Name = "leftUpDown"
         Me.leftUpDown.Size = New System.Drawing.Size(60, 19)
         Me.leftUpDown.TabIndex = 3
-        Me.leftUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'topUpDown
         '
@@ -154,7 +151,6 @@ Partial Class ImageTrimTool
         Me.topUpDown.Name = "topUpDown"
         Me.topUpDown.Size = New System.Drawing.Size(60, 19)
         Me.topUpDown.TabIndex = 1
-        Me.topUpDown.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label4
         '

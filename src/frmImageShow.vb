@@ -156,6 +156,8 @@ Partial Public Class frmImageShow
         AllowExif = True
         ' グリッド間隔(ツールバーのラベルの後ろに置く)
         spanToolUpDown = New ToolStripNumericUpDown With {.Name = "spanToolUpDown", .Minimum = 1, .Maximum = 4096}
+        ' The tool strip sizes the box to its control's least width, which is that of the spin buttons under Mono.
+        spanToolUpDown.NumericUpDown.MinimumSize = New Size(60, 0)
         ToolStrip1.Items.Add(spanToolUpDown)
         ' 画像編集ツール(表示時に ImageToolVisible が toolPanel へ載せる)
         _compassTool = New ImageCompassTool With {.OwnerForm = Me}
