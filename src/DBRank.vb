@@ -62,7 +62,7 @@ Public Class DBRank
         ' The default empty string skips the name filter, so every rank under the flag is
         ' returned. Quotes are doubled so the name stays inside the SQL string.
         If sValue <> String.Empty Then
-            sql.AppendLine("  AND ランク名称 = '" & Replace(sValue, "'", "''") & "*'")
+            sql.AppendLine("  AND ランク名称 = '" & Replace(sValue, "'", "''") & "'")
         End If
 
         sql.AppendLine(" ORDER BY 表示順位 ASC")
@@ -349,7 +349,7 @@ Public Class DBRank
 
         'SQL文設定
         sql.AppendLine("INSERT ")
-        sql.AppendLine("INTO ランクマスタ(番号, 切替フラグ, ランク名称, 表示順位) ")
+        sql.AppendLine("INTO 画像ランクマスタ(番号, 切替フラグ, ランク名称, 表示順位) ")
         sql.AppendLine("VALUES (" & info.RankNumber & ", " & info.ChangeFlagNumber & ", '" & Replace(info.RankName, "'", "''") & "', " & info.SortNumber & ")")
 
         Try
@@ -357,6 +357,7 @@ Public Class DBRank
             MyBase.ExecuteNonQuery(sql.ToString)
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
