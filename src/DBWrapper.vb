@@ -14,6 +14,11 @@ Public MustInherit Class DBWrapper
     Protected Overridable Overloads Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If _isNewConn Then
+                    AllClose()
+                ElseIf _oleDbReader IsNot Nothing Then
+                    ReaderClose()
+                End If
             End If
         End If
         ' Set on every call, so repeated calls skip the body.
@@ -32,7 +37,7 @@ Public MustInherit Class DBWrapper
     ''' <param name="oleTran">トランザクションインスタンス</param>
     ''' <remarks></remarks>
     Protected Sub New(oleConn As OleDbConnection, Optional oleTran As OleDbTransaction = Nothing)
-        If _conn Is Nothing Then
+        If oleConn Is Nothing Then
             ConnOpen()
             ' Records that this instance opened the connection itself.
             _isNewConn = True
