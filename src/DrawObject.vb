@@ -12,7 +12,7 @@ Public Class DrawObject
         Using g As Graphics = Graphics.FromImage(canvas)
 
             ' 背景を透明にする
-            g.FillRectangle(New SolidBrush(Color.Transparent), 0, 0, w, h)
+            g.FillRectangle(Brushes.Transparent, 0, 0, w, h)
             Dim scaleW As Double, scaleH As Double
             scaleW = w / img.Width
             scaleH = h / img.Height
