@@ -80,7 +80,7 @@ Public Class IniProfile : Implements IDisposable
     <System.Security.SuppressUnmanagedCodeSecurity()> _
     Private Shared Function GetPrivateProfileSection( _
         ByVal lpApplicationName As String, _
-            ByVal lpReturnedString As System.Text.StringBuilder, _
+            ByVal lpReturnedString As Byte(), _
             ByVal nSize As Integer, _
             ByVal lpFileName As String) _
         As Integer
@@ -358,20 +358,21 @@ Public Class IniProfile : Implements IDisposable
     Public Function GetSectionValues() As String()
         'パラメータのチェック
         If _filePath.Length <= 0 OrElse _
-            _applicationName.Length <= 0 OrElse _
-            _keyName.Length <= 0 Then
+            _applicationName.Length <= 0 Then
             Throw New ArgumentOutOfRangeException("パラメータが不正です。")
         End If
 
         '値を取得する
-        Dim builder As New System.Text.StringBuilder(_stringLength + 1)
+        Dim buffer(_stringLength) As Byte
         Dim result As String() = Nothing
+        Dim length As Integer
 
         ' A result of 0 means the section is missing or empty, and the method then returns Nothing
         ' rather than an empty array. Content longer than the buffer is cut off.
-        If GetPrivateProfileSection(Me._applicationName, builder, builder.Capacity, Me._filePath) <> 0 Then
+        length = GetPrivateProfileSection(Me._applicationName, buffer, buffer.Length, Me._filePath)
+        If length <> 0 Then
             ' The API separates key=value entries with null characters.
-            result = builder.ToString().Split(ControlChars.NullChar)
+            result = System.Text.Encoding.Default.GetString(buffer, 0, length).Split(ControlChars.NullChar)
         End If
 
         Return result
@@ -384,14 +385,13 @@ Public Class IniProfile : Implements IDisposable
     Public Function SetSectionValues(ByVal Value As String()) As Integer
         'パラメータのチェック
         If _filePath.Length <= 0 OrElse _
-            _applicationName.Length <= 0 OrElse _
-            _keyName.Length <= 0 Then
+            _applicationName.Length <= 0 Then
             Throw New ArgumentOutOfRangeException("パラメータが不正です。")
         End If
 
         ' Entries are expected as "key=value". They are joined with nulls and sent as ANSI, and
         ' the API replaces the section's existing keys with these. It returns nonzero on success.
-        Return WritePrivateProfileSection(Me._applicationName, String.Join(vbNullChar, Value), Me._filePath)
+        Return WritePrivateProfileSection(Me._applicationName, String.Join(vbNullChar, Value) & vbNullChar, Me._filePath)
     End Function
 
 #End Region
