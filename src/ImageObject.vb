@@ -470,18 +470,19 @@ Public Class ImageObject
             sb.AppendLine("  画像公開 = " & _ImageKaiin & ", ")
             sb.AppendLine("  コメント = '" & Replace(_ImageComment, "'", "''") & "', ")
             sb.AppendLine("  簡易コメント = '" & Replace(_ImageEasyComment, "'", "''") & "'")
-        Else
-            sb.AppendLine("INSERT 画像マスタ ")
-            sb.AppendLine("SET")
-            sb.AppendLine("  物件番号 = " & _ImageNo & ", ")
-            sb.AppendLine("  種類 = " & _ImageSyurui & ", ")
-            sb.AppendLine("  表示順 = " & _ImageOrder & ", ")
-            sb.AppendLine("  公開 = " & _ImageHpOpen & ", ")
-            sb.AppendLine("  画像公開 = " & _ImageKaiin & ", ")
-            sb.AppendLine("  コメント = '" & Replace(_ImageComment, "'", "''") & "', ")
-            sb.AppendLine("  簡易コメント = '" & Replace(_ImageEasyComment, "'", "''") & "'")
             sb.AppendLine("WHERE")
             sb.AppendLine("  ID = " & _ImageID & "")
+        Else
+            sb.AppendLine("INSERT INTO 画像マスタ ")
+            sb.AppendLine("  (物件番号, 種類, 表示順, 公開, 画像公開, コメント, 簡易コメント)")
+            sb.AppendLine("VALUES")
+            sb.AppendLine("  (" & _ImageNo & ", ")
+            sb.AppendLine("  " & _ImageSyurui & ", ")
+            sb.AppendLine("  " & _ImageOrder & ", ")
+            sb.AppendLine("  " & _ImageHpOpen & ", ")
+            sb.AppendLine("  " & _ImageKaiin & ", ")
+            sb.AppendLine("  '" & Replace(_ImageComment, "'", "''") & "', ")
+            sb.AppendLine("  '" & Replace(_ImageEasyComment, "'", "''") & "')")
         End If
 
         Return sb.ToString
@@ -747,7 +748,7 @@ Public Class ImageObject
         If strPath <> "" Then
             If System.IO.File.Exists(strPath) Then
                 datLastUpdate = System.IO.File.GetLastWriteTime(strPath)
-                strDate = Format(datLastUpdate, "yyyy/MM/dd hh:mm:ss")
+                strDate = Format(datLastUpdate, "yyyy/MM/dd HH:mm:ss")
             End If
         End If
 L0:
