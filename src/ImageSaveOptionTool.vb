@@ -144,7 +144,7 @@ Public Class ImageSaveOptionTool
                         param.JpegQuantum = .GetInteger(75)
                         .KeyName = "JpegFileSize" & itemString
                         param.JpegFileSize = .GetInteger(100)
-                        .KeyName = "JpegFileSizeUpperLimit"
+                        .KeyName = "JpegFileSizeUpperLimit" & itemString
                         param.JpegFileSizeUpperLimit = .GetBoolean(False)
                         .KeyName = "JpegProgressive" & itemString
                         param.JpegProgressive = .GetBoolean(False)
