@@ -89,45 +89,48 @@ Public Class ImageTrimTool
             End If
             '変更中のフラグを立てる
             _ownerForm._rectDrawCancel = True
+            Try
 
-            ' While _rectDrawCancel is True, regionUpDown_ValueChanged returns early. The Value
-            ' assignments below therefore do not write margins back into the rectangle being set.
-            With _ownerForm.mainImageKit
-                .RectLeft = rc.Left
-                .RectTop = rc.Top
-                .RectRight = rc.Right
-                .RectBottom = rc.Bottom
+                ' While _rectDrawCancel is True, regionUpDown_ValueChanged returns early. The Value
+                ' assignments below therefore do not write margins back into the rectangle being set.
+                With _ownerForm.mainImageKit
+                    .RectLeft = rc.Left
+                    .RectTop = rc.Top
+                    .RectRight = rc.Right
+                    .RectBottom = rc.Bottom
 
-                '上下左右のフィールドのセット
-                leftUpDown.Maximum = .ImageWidth
-                ' Maximum is set before Value because a NumericUpDown throws when Value is above
-                ' Maximum. The designer cap of 4096 would reject larger images.
-                leftUpDown.Value = .RectLeft
-                topUpDown.Maximum = .ImageHeight
-                topUpDown.Value = .RectTop
-                rightUpDown.Maximum = .ImageWidth
-                If .RectRight > 0 Then
-                    ' RectRight of zero or less counts as unset and shows the full width. Example:
-                    ' width 800 and RectRight 600 give a right margin of 200.
-                    rightUpDown.Value = Math.Abs(.RectRight - .ImageWidth)
-                Else
-                    rightUpDown.Value = .ImageWidth
-                End If
-                bottomUpDown.Maximum = .ImageHeight
-                If .RectBottom > 0 Then
-                    bottomUpDown.Value = Math.Abs(.RectBottom - .ImageHeight)
-                Else
-                    bottomUpDown.Value = .ImageHeight
-                End If
+                    '上下左右のフィールドのセット
+                    leftUpDown.Maximum = .ImageWidth
+                    ' Maximum is set before Value because a NumericUpDown throws when Value is above
+                    ' Maximum. The designer cap of 4096 would reject larger images.
+                    leftUpDown.Value = .RectLeft
+                    topUpDown.Maximum = .ImageHeight
+                    topUpDown.Value = .RectTop
+                    rightUpDown.Maximum = .ImageWidth
+                    If .RectRight > 0 Then
+                        ' RectRight of zero or less counts as unset and shows the full width. Example:
+                        ' width 800 and RectRight 600 give a right margin of 200.
+                        rightUpDown.Value = Math.Abs(.RectRight - .ImageWidth)
+                    Else
+                        rightUpDown.Value = .ImageWidth
+                    End If
+                    bottomUpDown.Maximum = .ImageHeight
+                    If .RectBottom > 0 Then
+                        bottomUpDown.Value = Math.Abs(.RectBottom - .ImageHeight)
+                    Else
+                        bottomUpDown.Value = .ImageHeight
+                    End If
 
-                ' The control is refreshed first so the new rectangle is drawn before the size
-                ' labels are updated.
-                .Refresh()
-                Me.Apply()
+                    ' The control is refreshed first so the new rectangle is drawn before the size
+                    ' labels are updated.
+                    .Refresh()
+                    Me.Apply()
 
-            End With
-            '変更中のフラグを降ろす
-            _ownerForm._rectDrawCancel = False
+                End With
+            Finally
+                '変更中のフラグを降ろす
+                _ownerForm._rectDrawCancel = False
+            End Try
 
         Catch ex As System.Exception
             LogWrite(Me.Name & ".SetTrimRegion", MessageType.Err, ex)
