@@ -170,19 +170,20 @@ Public Class PlanRoomDraw
                 Threading.Thread.Sleep(500)
 
                 'RoomDraw3を起動する
-                Dim hProcess As New System.Diagnostics.Process
-                With hProcess.StartInfo
-                    ' Not quoted: FileName is taken as one file, so an install folder containing
-                    ' spaces still resolves.
-                    .FileName = m_InstallPath & "RoomDraw3.exe"
-                    .Arguments = "/RL"
-                    ' Without the closing backslash, which Mono does not map when it changes folder.
-                    .WorkingDirectory = m_InstallPath.TrimEnd("\"c)
-                End With
-                hProcess.Start()
-                ' Blocks the calling thread until the program exits. Called on the UI thread,
-                ' the form cannot repaint meanwhile.
-                hProcess.WaitForExit()
+                Using hProcess As New System.Diagnostics.Process
+                    With hProcess.StartInfo
+                        ' Not quoted: FileName is taken as one file, so an install folder containing
+                        ' spaces still resolves.
+                        .FileName = m_InstallPath & "RoomDraw3.exe"
+                        .Arguments = "/RL"
+                        ' Without the closing backslash, which Mono does not map when it changes folder.
+                        .WorkingDirectory = m_InstallPath.TrimEnd("\"c)
+                    End With
+                    hProcess.Start()
+                    ' Blocks the calling thread until the program exits. Called on the UI thread,
+                    ' the form cannot repaint meanwhile.
+                    hProcess.WaitForExit()
+                End Using
 
                 ' The catch resets this too, so both exits leave the current directory at the
                 ' startup folder.
