@@ -10,7 +10,7 @@ Public Class SystemControlEx
     ''' Removes at most one trailing backslash.
     ''' </summary>
     Public Function VBRemoveBackslash(ByVal strPathName As String) As String
-        VBRemoveBackslash = IIf(Right(strPathName, 1) = "\", Left(strPathName, Len(strPathName) - 1), strPathName)
+        VBRemoveBackslash = If(Right(strPathName, 1) = "\", Left(strPathName, Len(strPathName) - 1), strPathName)
     End Function
     ''' <summary>
     ''' Cuts at the last backslash: "C:\a\b.txt" gives "C:\a", or "C:\a\" when blnOption is
@@ -34,15 +34,16 @@ Public Class SystemControlEx
         End If
     End Function
     ''' <summary>
-    ''' File name without extension. For "C:\a\plan.rd", 11 - 5 - 3 = 3 characters from position
-    ''' 6 gives "plan".
+    ''' File name without extension. For "C:\a\plan.rd", the 4 characters from position 6 up to
+    ''' the last dot give "plan".
     ''' </summary>
     Public Function VBFindFileName(ByVal strFileName As String) As String
         Dim lngStartFileName As Long = 1
         If InStr(strFileName, "\") > 0 Then
             lngStartFileName = Len(VBFindPathName(strFileName, True)) + 1
         End If
-        Dim lngEndFileName As Long = Len(strFileName) - Len(VBFindPathName(strFileName, True)) - Len(VBFindExtension(strFileName, True))
+        Dim lngDotPos As Long = InStrRev(strFileName, ".", -1, CompareMethod.Text)
+        Dim lngEndFileName As Long = If(lngDotPos >= lngStartFileName, lngDotPos - lngStartFileName, Len(strFileName) - lngStartFileName + 1)
 
         VBFindFileName = Mid(strFileName, lngStartFileName, lngEndFileName)
     End Function
