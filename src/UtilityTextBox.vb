@@ -176,7 +176,7 @@ Partial Public Class UtilityTextBox
                         If Me.Text <> "" Then
                             ' If parsing fails, the exception is swallowed and the text stays
                             ' as typed. For example, Int "-1234" becomes "-1,234".
-                            Dim num As Integer = Int32.Parse(Me.Text)
+                            Dim num As Decimal = Decimal.Parse(Me.Text)
                             Me.Text = num.ToString(LeaveFormat)
                         End If
                 End Select
