@@ -44,6 +44,7 @@ Public Class clsLog : Implements IDisposable
             LogValue = strLog & vbCrLf
 
             For nCou As Integer = 0 To MaxLine - 1
+                If nCou > 0 Then LogValue &= vbCr
                 LogValue &= StrPart(nCou)
             Next
         Else
