@@ -240,6 +240,7 @@ Partial Public Class frmImageShow
                 If DefineCommon.gImageObj.Check(m_Number, m_index, m_Class, m_Upload, m_Member) Then
                     MsgBox("画像ファイルが見つかりません。", _
                         MsgBoxStyle.Critical, "画像表示")
+                    WindowPosition.ReadWindowPosition(Me)
                     Me.Close()
                     Return
                 End If
@@ -264,6 +265,7 @@ Partial Public Class frmImageShow
             Else
                 ' Load is closing the form, so opacity 0 keeps it from flashing on screen first.
                 Me.Opacity = 0 ' 一度表示しないでCLOSEを行う
+                WindowPosition.ReadWindowPosition(Me)
                 _dialogResult = ImageDefine.ImageShowResult.None
                 Me.Close()
             End If
