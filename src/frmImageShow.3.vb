@@ -565,6 +565,11 @@ Partial Public Class frmImageShow
 			Case ImageDefine.ProcessStatusType.Editable
 				'編集中の場合は編集を終了しておく
 				EndEdit()
+
+			Case ImageDefine.ProcessStatusType.Trim, _
+			 ImageDefine.ProcessStatusType.Secret
+				'領域指定中の場合は領域指定を非表示にしておく
+				SetRectDrawEnable(FALSE, FALSE)
 		End Select
 
 		'======================
@@ -586,6 +591,11 @@ Partial Public Class frmImageShow
 			Case ImageDefine.ProcessStatusType.Editable
 				'編集中の場合は編集を終了しておく
 				EndEdit()
+
+			Case ImageDefine.ProcessStatusType.Trim, _
+			 ImageDefine.ProcessStatusType.Secret
+				'領域指定中の場合は領域指定を非表示にしておく
+				SetRectDrawEnable(FALSE, FALSE)
 		End Select
 
 		'======================
@@ -606,6 +616,11 @@ Partial Public Class frmImageShow
 			Case ImageDefine.ProcessStatusType.Editable
 				'編集中の場合は編集を終了しておく
 				EndEdit()
+
+			Case ImageDefine.ProcessStatusType.Trim, _
+			 ImageDefine.ProcessStatusType.Secret
+				'領域指定中の場合は領域指定を非表示にしておく
+				SetRectDrawEnable(FALSE, FALSE)
 		End Select
 
 		'======================
@@ -626,6 +641,11 @@ Partial Public Class frmImageShow
 			Case ImageDefine.ProcessStatusType.Editable
 				'編集中の場合は編集を終了しておく
 				EndEdit()
+
+			Case ImageDefine.ProcessStatusType.Trim, _
+			 ImageDefine.ProcessStatusType.Secret
+				'領域指定中の場合は領域指定を非表示にしておく
+				SetRectDrawEnable(FALSE, FALSE)
 		End Select
 
 		'======================
