@@ -389,7 +389,9 @@ Partial Public Class frmImageShow
                 End If
 
             End With
-            System.IO.File.SetLastWriteTime(fileName, DateTime.Now)
+            If saveDevice = ImageDefine.SaveDeviceType.File Then
+                System.IO.File.SetLastWriteTime(fileName, DateTime.Now)
+            End If
 
             '処理成功
             Return True
@@ -701,6 +703,7 @@ Partial Public Class frmImageShow
 
         Dim ikPrint As PrintDraw = Nothing
         Dim ret As Boolean = False
+        Dim docStarted As Boolean = False
         Dim sw As New Stopwatch()
         Try
             ikPrint = Me.mainImageKit.PrintDraw
@@ -725,6 +728,7 @@ Partial Public Class frmImageShow
                                     MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Return False
                 End If
+                docStarted = True
                 ikPrint.PrintStartPage()
 
                 Dim left, top, width, height As Integer
@@ -751,6 +755,7 @@ Partial Public Class frmImageShow
                 ikPrint.PrintEndPage()
                 ikPrint.PrintEndDoc()
                 ikPrint.PrintDeleteDC()
+                docStarted = False
 
                 Return True
             End With
@@ -763,6 +768,11 @@ Partial Public Class frmImageShow
             ' The directory is reset here as in the save dialog, because the print dialog can also
             ' change the current directory.
             Directory.SetCurrentDirectory(Application.StartupPath)
+            If docStarted Then
+                ikPrint.PrintEndPage()
+                ikPrint.PrintEndDoc()
+                ikPrint.PrintDeleteDC()
+            End If
             Utils.ReleaseComObject(ikPrint)
 
             sw.Stop()
