@@ -12,6 +12,7 @@ Public Class frmMultiImage
     Private _pageNo As Short = -1
     'Errorコード
     Private _errorCode As Integer = 0
+    Private _loadFailed As Boolean = False
     Public ReadOnly Property ErrorCode As Integer
         Get
             Return _errorCode
@@ -93,10 +94,11 @@ Public Class frmMultiImage
         End Try
     End Function
     Public Function ShowDlg() As Boolean
+        Me._loadFailed = False
         Me.ShowDialog()
-        ' Any result other than None counts as success, so Cancel also returns True; only a failed
-        ' load leaves None.
-        If Me.DialogResult <> Windows.Forms.DialogResult.None Then
+        ' Any result other than None counts as success, so Cancel also returns True; a failed
+        ' load returns False.
+        If Me._loadFailed = False AndAlso Me.DialogResult <> Windows.Forms.DialogResult.None Then
             Return True
         End If
         Return False
@@ -110,8 +112,9 @@ Public Class frmMultiImage
             Me.previousToolButton.Enabled = False
             Me.nextToolButton.Enabled = True
             If Me.Open() = False Then
-                ' None tells ShowDlg that the file could not be opened, and zero opacity keeps the
+                ' The flag tells ShowDlg that the file could not be opened, and zero opacity keeps the
                 ' form from being seen before it closes.
+                Me._loadFailed = True
                 Me.DialogResult = Windows.Forms.DialogResult.None
                 Me.Opacity = 0
                 Me.Close()
@@ -121,6 +124,7 @@ Public Class frmMultiImage
             Me.TopMost = True
         Catch ex As Exception
             Logger.LogWrite(Me.Name & ".frmMultiImage_Load", Logger.MessageType.Err, ex)
+            Me._loadFailed = True
             Me.DialogResult = Windows.Forms.DialogResult.None
             Me.Opacity = 0
             Me.Close()
@@ -131,7 +135,9 @@ Public Class frmMultiImage
         ' On page 0 the current page is reloaded rather than moved past the start.
         If Me._pageNo > 0 Then
             Me._pageNo -= 1
-            Me.Open()
+            If Me.Open() = False AndAlso Me._pageNo <> -1 Then
+                Me._pageNo += 1
+            End If
         ElseIf Me._pageNo = 0 Then
             Me.Open()
         End If
@@ -145,7 +151,9 @@ Public Class frmMultiImage
         ' On the last page the current page is reloaded rather than moved past the end.
         If Me._pageNo < Me._maxPageNo - 1 Then
             Me._pageNo += 1
-            Me.Open()
+            If Me.Open() = False AndAlso Me._pageNo <> -1 Then
+                Me._pageNo -= 1
+            End If
         ElseIf Me._pageNo = Me._maxPageNo - 1 Then
             Me.Open()
         End If
