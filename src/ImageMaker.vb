@@ -898,10 +898,11 @@ Public Class ImageMaker
             If blnRet = True Then
                 If IO.File.Exists(m_DestinateFile) Then
                     'jpegの解像度を取得する
-                    Dim fs As System.IO.FileStream = New System.IO.FileStream(m_DestinateFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                    Dim Size_W As Integer = System.Drawing.Image.FromStream(fs).Width
-                    Dim Size_H As Integer = System.Drawing.Image.FromStream(fs).Height
-                    fs.Close()
+                    Dim Size_W, Size_H As Integer
+                    Using fs As System.IO.FileStream = New System.IO.FileStream(m_DestinateFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                        Size_W = System.Drawing.Image.FromStream(fs).Width
+                        Size_H = System.Drawing.Image.FromStream(fs).Height
+                    End Using
                     'ファイル読み込み画像サイズ制限
                     If Size_W > 0 AndAlso Size_H > 0 AndAlso _
                         Size_W <= 4096 AndAlso Size_H <= 4096 Then

@@ -177,8 +177,14 @@ Public Class ucImageBox
                  filename, _
                  System.IO.FileMode.Open, _
                  System.IO.FileAccess.Read)
-        Dim img As Image = Image.FromStream(fs)
-        fs.Close()
+        Dim img As Image
+        Try
+            Using src As Image = Image.FromStream(fs)
+                img = New Bitmap(src)
+            End Using
+        Finally
+            fs.Close()
+        End Try
 
 
         Return img
@@ -260,35 +266,39 @@ Public Class ucImageBox
 	System.IO.FileMode.Open,
 	System.IO.FileAccess.Read)
 
-		'使用するイメージ変数を宣言
-		Dim img As Image = Image.FromStream(fs)
+		Try
+			'使用するイメージ変数を宣言
+			Dim img As Image = Image.FromStream(fs)
 
-		Dim ImageMasterResizedImage As Bitmap
+			Dim ImageMasterResizedImage As Bitmap
 
-		' The smaller ratio makes both sides fit while keeping the aspect ratio. An 800 by 600
-		' image gives ratios 0.2 and 0.267, so 0.2 is used and the result is 160 by 120. Images
-		' smaller than 160 are enlarged.
-		Dim ResizeRateWidth As Single = CSng(finalWidth / img.Width)
-		Dim ResizeRateHeight As Single = CSng(finalHeight / img.Height)
-		Dim ResizeRate As Single = Math.Min(ResizeRateWidth, ResizeRateHeight)
-		Dim ResizedSize As Size = New Size(CInt(ResizeRate * img.Width), CInt(ResizeRate * img.Height))
+			' The smaller ratio makes both sides fit while keeping the aspect ratio. An 800 by 600
+			' image gives ratios 0.2 and 0.267, so 0.2 is used and the result is 160 by 120. Images
+			' smaller than 160 are enlarged.
+			Dim ResizeRateWidth As Single = CSng(finalWidth / img.Width)
+			Dim ResizeRateHeight As Single = CSng(finalHeight / img.Height)
+			Dim ResizeRate As Single = Math.Min(ResizeRateWidth, ResizeRateHeight)
+			Dim ResizedSize As Size = New Size(CInt(ResizeRate * img.Width), CInt(ResizeRate * img.Height))
 
 
-		ImageMasterResizedImage = New System.Drawing.Bitmap(ResizedSize.Width, ResizedSize.Height)
-		Dim grDestImage As Graphics = Graphics.FromImage(ImageMasterResizedImage)
-		' The file stream stays open until the copy is drawn, so the returned bitmap no longer
-		' depends on the file.
-		grDestImage.DrawImage(img, 0, 0, ResizedSize.Width, ResizedSize.Height)
+			ImageMasterResizedImage = New System.Drawing.Bitmap(ResizedSize.Width, ResizedSize.Height)
+			Dim grDestImage As Graphics = Graphics.FromImage(ImageMasterResizedImage)
+			' The file stream stays open until the copy is drawn, so the returned bitmap no longer
+			' depends on the file.
+			grDestImage.DrawImage(img, 0, 0, ResizedSize.Width, ResizedSize.Height)
 
-		grDestImage.Dispose()
+			grDestImage.Dispose()
 
-		img.Dispose()
-		fs.Close()
-		fs.Dispose()
+			img.Dispose()
+			fs.Close()
+			fs.Dispose()
 
-		System.GC.Collect()
+			System.GC.Collect()
 
-		Return ImageMasterResizedImage
+			Return ImageMasterResizedImage
+		Finally
+			fs.Dispose()
+		End Try
 
 	End Function
 
