@@ -66,6 +66,7 @@ Public Class ToolTests
                      labels.Add(tool.destinateLabel.Text)
                      tool.executeButton.PerformClick()
                      sizes.Add(ImageSize(v))
+                     Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
                      v.saveMenuItem.PerformClick()
                  End Sub)
         Assert.Equal({"200 × 150", "200 × 200"}, labels)
@@ -87,6 +88,7 @@ Public Class ToolTests
                      tool.bottomUpDown.Value = 80
                      tool.executeButton.PerformClick()
                      size = ImageSize(v)
+                     Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
                      v.saveMenuItem.PerformClick()
                  End Sub)
         Assert.Equal(New Size(250, 200), size)
@@ -108,6 +110,7 @@ Public Class ToolTests
                      tool.angleUpDown.Value = 45
                      tool.executeButton.PerformClick()
                      sizes.Add(ImageSize(v))
+                     Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
                      v.saveMenuItem.PerformClick()
                  End Sub)
         Assert.Equal(New Size(300, 400), sizes(0))
@@ -131,6 +134,7 @@ Public Class ToolTests
                      tool.opacityUpDown.Value = opacity
                      tool.executeButton.PerformClick()
                      region = Rectangle.FromLTRB(v.mainImageKit.RectLeft, v.mainImageKit.RectTop, v.mainImageKit.RectRight, v.mainImageKit.RectBottom)
+                     Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
                      v.saveMenuItem.PerformClick()
                  End Sub)
         Dim changedInside As Integer, changedOutside As Integer, darkest As Integer = 765

@@ -204,6 +204,7 @@ Public Class ViewerTests
             Using dialog = AnswerFileDialog(source),
                   viewer = OnViewer(Sub(v)
                                         caption = v.fileNameLabel.Text
+                                        Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
                                         v.saveMenuItem.PerformClick()
                                     End Sub)
                 main.登録ToolStripMenuItem.PerformClick()
