@@ -319,11 +319,14 @@ Public Class ViewerTests
     <Fact>
     Public Sub SaveOptionsSetQualityPerKindWithSizesAndPreview()
         Using answer As New MessageBoxAnswer(), main = StartMain()
-            Dim before As String = Nothing, after As String = Nothing, preview As Integer
+            IO.File.WriteAllText(Path.Combine(SystemProperty.AppPath, "B_system", "1B_SysDat.ini"),
+                              "[ImageProperty]" & vbCrLf & "JpegParamsApplied2=1" & vbCrLf & "JpegFileSizeUpperLimit2=1" & vbCrLf)
+            Dim before As String = Nothing, after As String = Nothing, preview As Integer, upperLimit As Boolean
             Using viewer = OnViewer(Sub(v)
                                         v.saveOptionMenuItem.PerformClick()
                                         Dim tool = ShownTool(Of ImageSaveOptionTool)(v)
                                         Assert.True(tool.rbMode3.Checked)
+                                        upperLimit = tool.upperLimitLabel.Visible
                                         tool.quantumRadioButton.PerformClick()
                                         tool.quantumTrackBar.Value = 30
                                         GetType(ImageSaveOptionTool).GetMethod("quantumTrackBar_MouseUp", Hidden).Invoke(tool,
@@ -343,6 +346,7 @@ Public Class ViewerTests
             Assert.StartsWith(New FileInfo(file).Length.ToString("#,0"), after)
             Assert.NotEqual(before, after)
             Assert.Equal(400, preview)
+            Assert.True(upperLimit, "the kind's own upper-limit setting is read")
             Using ini As New IniProfile(DefineCommon._SystemDataFile)
                 ini.ApplicationName = "ImageProperty"
                 ini.KeyName = "SavePriority2"
@@ -440,11 +444,12 @@ Public Class ViewerTests
         Using answer As New MessageBoxAnswer(), main = StartMain()
             Dim settings As String = Path.Combine(SystemProperty.AppPath, "B_system", "1B_SysDat.ini")
             File.WriteAllText(settings, "[ImageProperty]" & vbCrLf & "ShowGrid=1" & vbCrLf & "GridSpan=25" & vbCrLf)
-            Dim grid As Boolean, span As Decimal
+            Dim grid As Boolean, span As Decimal, location As Point
             Using viewer = OnViewer(Sub(v)
                                         grid = v.gridMenuItem.Checked
                                         span = v.spanToolUpDown.Value
                                         v.rulerMenuItem.PerformClick()
+                                        v.Location = New Point(123, 45)
                                         v.closeMenuItem.PerformClick()
                                     End Sub)
                 DoubleClickTile(main)
@@ -452,6 +457,26 @@ Public Class ViewerTests
             Assert.True(grid)
             Assert.Equal(25D, span)
             Assert.Contains("ShowRuler=1", File.ReadAllText(settings))
+
+            ' 登録 with its file dialog cancelled closes the viewer without moving the stored position.
+            Dim cancel As New Timer With {.Interval = 100}
+            AddHandler cancel.Tick,
+                Sub()
+                    Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+                    If dialog Is Nothing Then Return
+                    cancel.Stop()
+                    dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
+                End Sub
+            cancel.Start()
+            main.登録ToolStripMenuItem.PerformClick()
+            cancel.Dispose()
+            Using viewer = OnViewer(Sub(v)
+                                        location = v.Location
+                                        v.closeMenuItem.PerformClick()
+                                    End Sub)
+                DoubleClickTile(main)
+            End Using
+            Assert.Equal(New Point(123, 45), location)
         End Using
     End Sub
 
