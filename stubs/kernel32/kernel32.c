@@ -169,7 +169,7 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
     return 1;
 }
 
-/* SHELLEXECUTEINFO as the program declares it (frmImageShow.6.vb), laid out as C lays it out:
+/* SHELLEXECUTEINFO as the program declares it (frmImageShow.ImageOperations.vb), laid out as C lays it out:
  * 112 bytes with 64-bit pointers. Mono passes its strings as UTF-8. */
 typedef struct {
     unsigned int cbSize, fMask;
