@@ -65,7 +65,7 @@ Public Class MaxByteLengthTextBox
 			Else
 				Me.ContextMenu = _contextMenu
 			End If
-			SendMessage(Me.Handle, EM_SETREADONLY, (If(value, CType(-1, Integer), CType(0, Integer))), 0)
+			SendMessage(Me.Handle, EM_SETREADONLY, If(value, -1, 0), 0)
 			MyBase.ReadOnly = value
 		End Set
 	End Property
