@@ -899,9 +899,10 @@ Public Class ImageMaker
                 If IO.File.Exists(m_DestinateFile) Then
                     'jpegの解像度を取得する
                     Dim Size_W, Size_H As Integer
-                    Using fs As System.IO.FileStream = New System.IO.FileStream(m_DestinateFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                        Size_W = System.Drawing.Image.FromStream(fs).Width
-                        Size_H = System.Drawing.Image.FromStream(fs).Height
+                    Using fs As System.IO.FileStream = New System.IO.FileStream(m_DestinateFile, System.IO.FileMode.Open, System.IO.FileAccess.Read),
+                          img As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
+                        Size_W = img.Width
+                        Size_H = img.Height
                     End Using
                     'ファイル読み込み画像サイズ制限
                     If Size_W > 0 AndAlso Size_H > 0 AndAlso _
