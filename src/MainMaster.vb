@@ -730,6 +730,8 @@ Partial Public Class MainMaster
                     ' made stay written.
                     If InitOrder = 0 Or DstOrder = 0 Then
                         MsgBox("不正表示順0判定に付き、移動処理を終了します。")
+                        Me.pnlMoveRegion.Enabled = True
+                        Me.Enabled = True
                         Exit Sub
                     End If
 
@@ -1055,13 +1057,13 @@ Code_ExitProc:
             ElseIf PX1 = True And PY1 = True And PY2 = True Then
 
                 dblMesekiTate = CoorTemp.P2.Y - CoorTemp.P1.Y
-                dblMesekiYoko = CoorTemp.P2.X - CoorTemp.P1.X - (CoorTemp.P2.X - ctl.Left)
+                dblMesekiYoko = CoorTemp.P2.X - CoorTemp.P1.X - (ctl.Left - CoorTemp.P1.X)
                 dblMenseki = dblMesekiTate * dblMesekiYoko
 
                 'ROOP5:S,X,Y　TRUE()
             ElseIf PX2 = True And PY1 = True And PY2 = True Then
                 dblMesekiTate = CoorTemp.P2.Y - CoorTemp.P1.Y
-                dblMesekiYoko = CoorTemp.P2.X - ctl.Left
+                dblMesekiYoko = CoorTemp.P2.X - CoorTemp.P1.X - (CoorTemp.P1.X - ctl.Left)
                 dblMenseki = dblMesekiTate * dblMesekiYoko
 
                 'ROOP6:Z,X　TRUE

@@ -338,11 +338,11 @@ Public Class frmImageSelect
                         dblMenseki = dblHeight * dblWidth
                     ElseIf boolBlockLeftChk And boolBlockUpChk And boolBlockBottomChk Then
                         dblHeight = (.P2.Y - .P1.Y)
-                        dblWidth = (.P2.X - .P1.X) - (.P2.X - ctl.Left)
+                        dblWidth = (.P2.X - .P1.X) - (ctl.Left - .P1.X)
                         dblMenseki = dblHeight * dblWidth
                     ElseIf boolBlockRightChk And boolBlockUpChk And boolBlockBottomChk Then
                         dblHeight = (.P2.Y - .P1.Y)
-                        dblWidth = (.P2.X - ctl.Left)
+                        dblWidth = (.P2.X - .P1.X) - (.P1.X - ctl.Left)
                         dblMenseki = dblHeight * dblWidth
 
                     ElseIf boolBlockLeftChk And boolBlockUpChk Then

@@ -53,13 +53,20 @@ Public Class ImportTests
         Dim notes As String = Path.Combine(folder, "notes.txt")
         File.WriteAllText(notes, "")
         Dim names As New List(Of String)
+        Dim target As String = Nothing
         Using answer As New MessageBoxAnswer(), form As New MainMaster(), closer As New Timer With {.Interval = 200}
             AddHandler closer.Tick, Sub()
                                         Dim dlg = Application.OpenForms.OfType(Of frmImageSelect)().FirstOrDefault()
                                         If dlg Is Nothing OrElse Not dlg.Visible Then Return
                                         closer.Stop()
                                         names.Add(dlg.Text)
-                                        names.AddRange(dlg.pnlMoveRegion.Controls.OfType(Of ucImageBox)().Select(Function(u) u.lblName.Text))
+                                        Dim tiles = dlg.pnlMoveRegion.Controls.OfType(Of ucImageBox)()
+                                        names.AddRange(tiles.Select(Function(u) u.lblName.Text))
+                                        ' Dragged 1.3 cells, the first tile covers most of the second and a little of the empty third.
+                                        Dim first = tiles.First(Function(u) u.Tag.ToString() = "0")
+                                        Mouse(first, "OnMouseDown", 20, 20)
+                                        Mouse(first, "OnMouseMove", 20 + (tiles.First(Function(u) u.Tag.ToString() = "1").Left - first.Left) * 13 \ 10, 20)
+                                        target = String.Join(",", tiles.Where(Function(u) u.ImageSelect).Select(Function(u) u.Tag.ToString()))
                                         dlg.Close()
                                     End Sub
             form.Show()
@@ -70,6 +77,7 @@ Public Class ImportTests
             Assert.Empty(answer.Texts)
             Assert.EndsWith("枚数：2", names(0))
             Assert.Equal({"a", "b"}, names.Skip(1).OrderBy(Function(n) n).ToArray())
+            Assert.Equal("1", target)
         End Using
     End Sub
 

@@ -341,6 +341,14 @@ Public Class MainMasterTests
             Assert.Equal({"コメント2", "コメント1"}, {Row(2, 1)("コメント"), Row(2, 2)("コメント")})
             Assert.Equal(New Point(7, 7), tile.Location)
             Assert.True(DefineCommon._EstMastUpdate)
+
+            ' Dragged 1.3 cells, the tile covers most of the next cell and a little of the empty one after it.
+            Raise(tile, "Control_MouseDown", tile.picImage, New MouseEventArgs(MouseButtons.Left, 1, 200, 150, 0))
+            Raise(tile, "Control_MouseMove", tile.picImage, New MouseEventArgs(MouseButtons.Left, 0, 200 + cellWidth * 13 \ 10, 150, 0))
+            Raise(tile, "Control_MouseUp", tile.picImage, New MouseEventArgs(MouseButtons.Left, 1, 200 + cellWidth * 13 \ 10, 150, 0))
+            Using first As Image = Image.FromFile(Full("B_Jpeg\4\k1001p4.jpg")), second As Image = Image.FromFile(Full("B_Html\kaiin\5\k1001p5.jpg"))
+                Assert.Equal({100, 200}, {first.Width, second.Width})
+            End Using
         End Using
     End Sub
 
