@@ -790,6 +790,7 @@ Public Class ImageMaker
                     If IO.File.Exists(MoveTo) = False Then
                         IO.File.Move(MoveFrom, MoveTo)
                     Else
+                        IO.File.Delete(MoveTo)
                         IO.File.Move(MoveFrom, MoveTo)
                     End If
                     IO.File.SetLastWriteTime(MoveTo, Date.Now)

@@ -882,7 +882,13 @@ Public Class frmImageSelect
 
             AddHandler .ProgressConverting, AddressOf ProgressConverting
 
-            .DropImageWrite()
+            Try
+                .DropImageWrite()
+                ' Reached only when DropImageWrite returns; if it throws, _TorokuOK stays False.
+                Me._TorokuOK = True
+            Catch ex As Exception
+                MsgBox("画像の取込に失敗しました。" & ControlChars.CrLf & ex.Message, MsgBoxStyle.Critical, "画像取込失敗")
+            End Try
 
             ProgressClose()
 
@@ -890,8 +896,6 @@ Public Class frmImageSelect
 
         End With
 
-        ' Reached only when DropImageWrite returns; if it throws, _TorokuOK stays False.
-        Me._TorokuOK = True
         ImgMaker.Dispose()
         ImgMaker = Nothing
         Me.Close()

@@ -115,6 +115,9 @@ Public Class ImportTests
         Dim jpg As Func(Of Integer, String) = Function(f) Path.Combine(folder, If(f = 5, "B_Html", "B_Jpeg"), f.ToString(), "k1001p" & f & ".jpg")
         Directory.CreateDirectory(Path.GetDirectoryName(jpg(4)))
         MakeImage(jpg(4), 50, 50, Color.Lime, Imaging.ImageFormat.Jpeg)
+        ' A file with no row stands in the slot that the shifted image moves to.
+        Directory.CreateDirectory(Path.GetDirectoryName(jpg(6)))
+        MakeImage(jpg(6), 50, 50, Color.Magenta, Imaging.ImageFormat.Jpeg)
         Using db As New DBImage(Nothing, Nothing)
             db.AddImageMst(New MstImageInfo With {.ImageMastBukkenNo = 1001, .ImageMastSyurui = 2, .ImageMastOrder = 1, .ImageMastComment = "", .ImageMastEasyComment = "old"})
             db.DBClose()
@@ -141,7 +144,7 @@ Public Class ImportTests
             WriteIni(DefineCommon._SystemDataFile, "Default", "Default_ImageHP", "010000000000000000000")
             driver.Start()
             Drop(form, {a, b})
-            Assert.True(WaitFor(Function() File.Exists(jpg(6)) AndAlso form.Enabled))
+            Assert.True(WaitFor(Function() File.Exists(jpg(5)) AndAlso form.Enabled))
             Assert.Empty(answer.Texts)
             Dim shown = form.pnlMoveRegion.Controls.OfType(Of ucImageBox)().Where(Function(u) u.Visible).Select(Function(u) Path.GetFileName(u.ImagePath.Replace("\", "/")))
             Assert.Equal({"k1001p4.jpg", "k1001p5.jpg", "k1001p6.jpg"}, shown.OrderBy(Function(n) n).ToArray())
@@ -159,6 +162,30 @@ Public Class ImportTests
             Assert.Equal({"entrance", "", "old"}, rows.Cast(Of DataRow)().Select(Function(r) r("簡易コメント").ToString()).ToArray())
             Assert.Equal({0L, 1L, 0L}, rows.Cast(Of DataRow)().Select(Function(r) CLng(r("公開"))).ToArray())
             db.DBClose()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFailedImportIsReportedAndItsProgressClosed()
+        Dim folder As String = NewProgramFolder()
+        Dim a As String = MakeImage(Path.Combine(folder, "a.png"), 120, 90, Color.Red, Imaging.ImageFormat.Png)
+        ' A file stands where the folder of the first slot is to be made.
+        Directory.CreateDirectory(Path.Combine(folder, "B_Jpeg"))
+        File.WriteAllText(Path.Combine(folder, "B_Jpeg", "4"), "")
+        Using answer As New MessageBoxAnswer(), form As New MainMaster(), driver As New Timer With {.Interval = 200}
+            AddHandler driver.Tick, Sub()
+                                        Dim dlg = Application.OpenForms.OfType(Of frmImageSelect)().FirstOrDefault()
+                                        If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                        driver.Stop()
+                                        dlg.pbSave.PerformClick()
+                                    End Sub
+            form.Show()
+            Assert.True(WaitFor(Function() form.Text.Contains("物件番号:1001")))
+            driver.Start()
+            Drop(form, {a})
+            Assert.True(WaitFor(Function() answer.Texts.Count > 0 AndAlso form.Enabled))
+            Assert.StartsWith("画像の取込に失敗しました。", answer.Texts.Single())
+            Assert.Empty(Application.OpenForms.OfType(Of ProgressDialogExForm)())
         End Using
     End Sub
 
