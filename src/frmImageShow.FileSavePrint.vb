@@ -81,35 +81,36 @@ Partial Public Class frmImageShow
                 ' multi-page files and defaults to 0.
                 ikFile.LoadPage = pageNo
                 ikFile.FileName = fileName
-                If ikFile.LoadFile(LoadFileConstants.ikReadDefault) Then
-                    '画像属性取得
-                    If Not ikFile.GetImageFileType() Then
-                        MessageBox.Show("ファイルオープン時にエラーが発生しました。" + ControlChars.CrLf + _
-                                        "エラーコード：" + .ErrorStatus.ToString(),
+                ' The header is read and the size checked before LoadFile replaces the shown image.
+                '画像属性取得
+                If Not ikFile.GetImageFileType() Then
+                    MessageBox.Show("ファイルオープン時にエラーが発生しました。" + ControlChars.CrLf + _
+                                    "エラーコード：" + .ErrorStatus.ToString(),
+                                    "ファイルオープンエラー",
+                                    MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Return False
+                End If
+
+                ' The size limits apply only to a normal open. An Exif-only read skips them.
+                If Not exifOpenOnly Then
+                    '画像が1px以下なら処理しない
+                    If ikFile.FileWidth <= 0 OrElse ikFile.FileHeight <= 0 Then
+                        MessageBox.Show("画像サイズの大きさが1ピクセルよりも小さい画像は取得できません。",
                                         "ファイルオープンエラー",
                                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Return False
                     End If
 
-                    ' The size limits apply only to a normal open. An Exif-only read skips them.
-                    If Not exifOpenOnly Then
-                        '画像が1px以下なら処理しない
-                        If ikFile.FileWidth <= 0 OrElse ikFile.FileHeight <= 0 Then
-                            MessageBox.Show("画像サイズの大きさが1ピクセルよりも小さい画像は取得できません。",
-                                            "ファイルオープンエラー",
-                                            MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            Return False
-                        End If
-
-                        '画像が4096ピクセル以上なら処理しない
-                        If ikFile.FileWidth > 4096 OrElse ikFile.FileHeight > 4096 Then
-                            MessageBox.Show("画像サイズの大きさが4096ピクセルを超える画像は取得できません。",
-                                            "ファイルオープンエラー",
-                                            MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                            Return False
-                        End If
+                    '画像が4096ピクセル以上なら処理しない
+                    If ikFile.FileWidth > 4096 OrElse ikFile.FileHeight > 4096 Then
+                        MessageBox.Show("画像サイズの大きさが4096ピクセルを超える画像は取得できません。",
+                                        "ファイルオープンエラー",
+                                        MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        Return False
                     End If
+                End If
 
+                If ikFile.LoadFile(LoadFileConstants.ikReadDefault) Then
                     ' These are cleared before any Exif check, so a file without GPS data never
                     ' keeps the previous file's values.
                     Me._isExif = False

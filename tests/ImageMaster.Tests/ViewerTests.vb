@@ -200,16 +200,23 @@ Public Class ViewerTests
         Using answer As New MessageBoxAnswer(), main = StartMain()
             Dim source As String = Path.Combine(SystemProperty.AppPath, "new.jpg")
             MakeJpeg(source, 640, 480)
+            Dim tooWide As String = Path.Combine(SystemProperty.AppPath, "wide.jpg")
+            MakeJpeg(tooWide, 5000, 20)
             Dim caption As String = Nothing
             Using dialog = AnswerFileDialog(source),
                   viewer = OnViewer(Sub(v)
                                         caption = v.fileNameLabel.Text
+                                        ' A file past 4096 pixels is refused and leaves the shown image as it is.
+                                        Using wide = AnswerFileDialog(tooWide)
+                                            v.openMenuItem.PerformClick()
+                                        End Using
                                         Assert.True(WaitFor(Function() v.saveMenuItem.Enabled))
                                         v.saveMenuItem.PerformClick()
                                     End Sub)
                 main.登録ToolStripMenuItem.PerformClick()
             End Using
             Assert.Equal("new.jpg", caption)
+            Assert.Contains("4096", answer.Texts.Single())
             Dim saved As String = Path.Combine(SystemProperty.AppPath, "B_Jpeg", "5", "k1001p5.jpg")
             Using img = Image.FromFile(saved)
                 Assert.Equal(640, img.Width)
