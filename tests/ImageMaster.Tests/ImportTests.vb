@@ -185,7 +185,7 @@ Public Class ImportTests
             Drop(form, {a})
             Assert.True(WaitFor(Function() answer.Texts.Count > 0 AndAlso form.Enabled))
             Assert.StartsWith("画像の取込に失敗しました。", answer.Texts.Single())
-            Assert.Empty(Application.OpenForms.OfType(Of ProgressDialogExForm)())
+            Assert.True(WaitFor(Function() Not Application.OpenForms.OfType(Of ProgressDialogExForm)().Any()))
         End Using
     End Sub
 
